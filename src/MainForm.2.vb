@@ -422,31 +422,31 @@ Partial Public Class MainForm
     ''' InitializeComponent runs and the form cannot be created. Each image must also be disposed in
     ''' MainForm_Disposed.
     ''' </summary>
-    Public kabe_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\kabe\k001.bmp")
-    Public yuka_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\yuka\y001.bmp")
-    Public space_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\space\s001.bmp")
-    Public object_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\object\o001.bmp")
-    Public icon_page_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\icon_page.png")
+    Public kabe_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/kabe/k001.bmp")
+    Public yuka_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/yuka/y001.bmp")
+    Public space_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/space/s001.bmp")
+    Public object_img_forList As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/object/o001.bmp")
+    Public icon_page_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/icon_page.png")
     ''' <summary>
     ''' This is loaded as a separate instance from kabe_img_forList, so the two are disposed
     ''' independently.
     ''' </summary>
-    Public kabe_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\kabe\k001.bmp")
-    Public yuka_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\yuka\y001.bmp")
-    Public space_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\space\s001.bmp")
-    Public object_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\object\o001.bmp")
-    Public NowPosMarker_N_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\nowpos_n.bmp")
-    Public NowPosMarker_E_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\nowpos_e.bmp")
-    Public NowPosMarker_W_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\nowpos_w.bmp")
-    Public NowPosMarker_S_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\nowpos_s.bmp")
-    Public MessageMark_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\MessageMark.bmp")
-    Public MessageMark2_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\MessageMark2.bmp")
-    Public yajirusi001_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\yajirusi001.bmp")
-    Public control_menu_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\control_menu.bmp")
-    Public map_select_img As Image = Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\map_select.jpg")
-    Public DM_Kabe1_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\DM_Kabe_1.jpg")
-    Public DM_Kabe2_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\DM_Kabe_2.jpg")
-    Public KeyArrow_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "\image\icon\32\Arrow.png")
+    Public kabe_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/kabe/k001.bmp")
+    Public yuka_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/yuka/y001.bmp")
+    Public space_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/space/s001.bmp")
+    Public object_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/object/o001.bmp")
+    Public NowPosMarker_N_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/nowpos_n.bmp")
+    Public NowPosMarker_E_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/nowpos_e.bmp")
+    Public NowPosMarker_W_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/nowpos_w.bmp")
+    Public NowPosMarker_S_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/nowpos_s.bmp")
+    Public MessageMark_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/MessageMark.bmp")
+    Public MessageMark2_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/MessageMark2.bmp")
+    Public yajirusi001_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/yajirusi001.bmp")
+    Public control_menu_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/control_menu.bmp")
+    Public map_select_img As Image = Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/map_select.jpg")
+    Public DM_Kabe1_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/DM_Kabe_1.jpg")
+    Public DM_Kabe2_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/DM_Kabe_2.jpg")
+    Public KeyArrow_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath + "/image/icon/32/Arrow.png")
 
     ''' <summary>
     ''' Field initializers, including the image loads above, have already run when this line

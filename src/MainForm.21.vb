@@ -427,7 +427,7 @@ Partial Public Class MainForm
 				' The outer Try reports any failure while writing the temp files as a missing temp
 				' folder. The inner Try covers only opening the page.
 				Try
-					fn_Head = My.Application.Info.DirectoryPath & "\temp\map_html"
+					fn_Head = My.Application.Info.DirectoryPath & "/temp/map_html"
 					For i = 0 To map_max_floor
 						Create_HtmlFileName(i) = ""
 						Create_HtmlTitle(i) = ""
@@ -503,7 +503,7 @@ Partial Public Class MainForm
 				End If
 				Call Map_GraphicFile_Axis_Print(now_floor)
 				i = now_floor + 1
-				fn_Head = My.Application.Info.DirectoryPath & "\temp\map_html"
+				fn_Head = My.Application.Info.DirectoryPath & "/temp/map_html"
 				fn_Body = fn_Head & i.ToString & ".png"
 				MapScreen.Image.Save(fn_Body, System.Drawing.Imaging.ImageFormat.Png)
 

@@ -6,18 +6,6 @@ Imports System.IO
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Dim text_folder As Integer,
-        text_is_none As Integer,
-        text_error As Integer,
-        text_Specified_file_unknown As Integer,
-        text_East As Integer,
-        text_West As Integer,
-        text_South As Integer,
-        text_North As Integer,
-        text_x As Integer,
-        text_y As Integer,
-        text_kakko2 As Integer,
-        text_kakko2_kaeshi As Integer
 
 
 
@@ -705,7 +693,7 @@ Partial Public Class MainForm
         Next
         kaisu = 0
 
-        Dim mx, my As Long
+        Dim mx, mouse_y As Long
         Dim BuffX, BuffY As Integer
         Dim parts_Cnt As Integer
 
@@ -899,14 +887,14 @@ Lbl_Delete_Cansel:
                             Next
 
                             mx = System.Windows.Forms.Cursor.Position.X
-                            my = System.Windows.Forms.Cursor.Position.Y
+                            mouse_y = System.Windows.Forms.Cursor.Position.Y
 
                             ' The chooser opens 32 pixels left of and 16 below the cursor in
                             ' screen coordinates, kept at least 8 from the top-left corner.
                             mx = mx - 32
-                            my = my + 16
+                            mouse_y = mouse_y + 16
                             If mx < 8 Then mx = 8
-                            If my < 8 Then my = 8
+                            If mouse_y < 8 Then mouse_y = 8
 
                             ' 255 means nothing was chosen. If the dialog leaves it unchanged, no
                             ' layer in the Select below is cleared.
@@ -918,7 +906,7 @@ Lbl_Delete_Cansel:
                             BuffX = MPosX
                             BuffY = MPosY
 
-                            ItemDeleteForm.ShowDialog(Me, mx, my, kaisu)
+                            ItemDeleteForm.ShowDialog(Me, mx, mouse_y, kaisu)
 
                             Select Case ItemDeleteForm.DialogResult
 

@@ -15,10 +15,10 @@ Partial Public Class MainForm
         Dim FileName(3) As String
 
         ' The list images always come from the base folder, whatever the tile size.
-        kabe_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\kabe\" + PartsTypeFileName(PartsType, 0))
-        yuka_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\yuka\" + PartsTypeFileName(PartsType, 1))
-        space_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\space\" + PartsTypeFileName(PartsType, 2))
-        object_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\object\" + PartsTypeFileName(PartsType, 3))
+        kabe_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/kabe/" + PartsTypeFileName(PartsType, 0))
+        yuka_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/yuka/" + PartsTypeFileName(PartsType, 1))
+        space_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/space/" + PartsTypeFileName(PartsType, 2))
+        object_img_forList = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/object/" + PartsTypeFileName(PartsType, 3))
 
         ' Only sizes 16, 24 and 32 are handled. Sizes 24 and 32 read from a subfolder of that
         ' name.
@@ -28,46 +28,46 @@ Partial Public Class MainForm
                 Case 16
                     FileName(ii) = PartsTypeFileName(PartsType, ii)
                 Case 24
-                    FileName(ii) = "24\" & PartsTypeFileName(PartsType, ii)
+                    FileName(ii) = "24/" & PartsTypeFileName(PartsType, ii)
                 Case 32
-                    FileName(ii) = "32\" & PartsTypeFileName(PartsType, ii)
+                    FileName(ii) = "32/" & PartsTypeFileName(PartsType, ii)
             End Select
 
         Next ii
 
-        kabe_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\kabe\" + FileName(0))
-        yuka_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\yuka\" + FileName(1))
-        space_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\space\" + FileName(2))
-        object_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\object\" + FileName(3))
+        kabe_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/kabe/" + FileName(0))
+        yuka_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/yuka/" + FileName(1))
+        space_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/space/" + FileName(2))
+        object_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/object/" + FileName(3))
 
         Select Case MapPartsSize
             Case 16
-                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "nowpos_n.bmp")
-                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "nowpos_e.bmp")
-                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "nowpos_w.bmp")
-                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "nowpos_s.bmp")
-                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "MessageMark.bmp")
-                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "MessageMark2.bmp")
-                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "DM_Kabe_1.jpg")
-                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "DM_Kabe_2.jpg")
+                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "nowpos_n.bmp")
+                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "nowpos_e.bmp")
+                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "nowpos_w.bmp")
+                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "nowpos_s.bmp")
+                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "MessageMark.bmp")
+                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "MessageMark2.bmp")
+                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "DM_Kabe_1.jpg")
+                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "DM_Kabe_2.jpg")
             Case 24
-                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\nowpos_n.bmp")
-                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\nowpos_e.bmp")
-                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\nowpos_w.bmp")
-                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\nowpos_s.bmp")
-                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\MessageMark.bmp")
-                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\MessageMark2.bmp")
-                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\DM_Kabe_1.jpg")
-                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "24\DM_Kabe_2.jpg")
+                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/nowpos_n.bmp")
+                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/nowpos_e.bmp")
+                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/nowpos_w.bmp")
+                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/nowpos_s.bmp")
+                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/MessageMark.bmp")
+                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/MessageMark2.bmp")
+                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/DM_Kabe_1.jpg")
+                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "24/DM_Kabe_2.jpg")
             Case 32
-                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\nowpos_n.bmp")
-                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\nowpos_e.bmp")
-                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\nowpos_w.bmp")
-                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\nowpos_s.bmp")
-                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\MessageMark.bmp")
-                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\MessageMark2.bmp")
-                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\DM_Kabe_1.jpg")
-                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "\image\icon\" & "32\DM_Kabe_2.jpg")
+                NowPosMarker_N_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/nowpos_n.bmp")
+                NowPosMarker_E_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/nowpos_e.bmp")
+                NowPosMarker_W_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/nowpos_w.bmp")
+                NowPosMarker_S_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/nowpos_s.bmp")
+                MessageMark_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/MessageMark.bmp")
+                MessageMark2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/MessageMark2.bmp")
+                DM_Kabe1_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/DM_Kabe_1.jpg")
+                DM_Kabe2_img = New System.Drawing.Bitmap(My.Application.Info.DirectoryPath + "/image/icon/" & "32/DM_Kabe_2.jpg")
         End Select
 
         ' The floor images and the DM_Kabe images get no transparency.
@@ -252,11 +252,11 @@ Partial Public Class MainForm
 
                 Select Case MapPartsSize
                     Case 16
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/" + "map_select.jpg")
                     Case 24
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\24\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/24/" + "map_select.jpg")
                     Case 32
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\32\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/32/" + "map_select.jpg")
                 End Select
 
             Case 1
@@ -269,11 +269,11 @@ Partial Public Class MainForm
 
                 Select Case MapPartsSize
                     Case 16
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\" + "map_select2.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/" + "map_select2.jpg")
                     Case 24
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\24\" + "map_select2.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/24/" + "map_select2.jpg")
                     Case 32
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\32\" + "map_select2.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/32/" + "map_select2.jpg")
                 End Select
 
             Case Else
@@ -286,11 +286,11 @@ Partial Public Class MainForm
 
                 Select Case MapPartsSize
                     Case 16
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/" + "map_select.jpg")
                     Case 24
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\24\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/24/" + "map_select.jpg")
                     Case 32
-                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "\image\icon\32\" + "map_select.jpg")
+                        map_select_img = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath + "/image/icon/32/" + "map_select.jpg")
                 End Select
 
         End Select

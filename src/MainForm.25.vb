@@ -794,6 +794,32 @@ Partial Public Class MainForm
         NowPos_PrintChk(NowPos_Y, NowPos_X)
     End Sub
 
+    ''' <summary>
+    ''' Arrow keys of the main window (sw = 0) and of the 3D view window (sw = 1). MapMove_KeyConfigType(sw)
+    ''' picks the layout: 0 = Up is forward, Right/Left/Down turn; 1 = move in the pressed direction.
+    ''' </summary>
+    Friend Sub ArrowKeyPress_Up(ByVal sw As Integer)
+        If MapMove_KeyConfigType(sw) = 0 Then NowPos_F_Run() Else NowPos_N_Run()
+        ArrowKeyPress_End()
+    End Sub
+    Friend Sub ArrowKeyPress_Right(ByVal sw As Integer)
+        If MapMove_KeyConfigType(sw) = 0 Then NowPos_R_Run() Else NowPos_E_Run()
+        ArrowKeyPress_End()
+    End Sub
+    Friend Sub ArrowKeyPress_Left(ByVal sw As Integer)
+        If MapMove_KeyConfigType(sw) = 0 Then NowPos_L_Run() Else NowPos_W_Run()
+        ArrowKeyPress_End()
+    End Sub
+    Friend Sub ArrowKeyPress_Down(ByVal sw As Integer)
+        If MapMove_KeyConfigType(sw) = 0 Then NowPos_T_Run() Else NowPos_S_Run()
+        ArrowKeyPress_End()
+    End Sub
+    Private Sub ArrowKeyPress_End()
+        '現在地が画面外に出たら画面を移動し、3D画面を更新する
+        MapScreen_NowPos_Center(True, 0)
+        If ViewDisplayForm_Sw = True Then ViewDisplayForm.ViewDisplay_NowPosPrint()
+    End Sub
+
     Friend Sub NowPos_MarkerOnOff()
         '現在地マーカーの表示非表示処理
 

@@ -32,10 +32,10 @@ Partial Public Class MainForm
                         Select Case KabeTypeChk
                             Case 0
                                 Pim = mapdata_yuka(now_floor, MPosY, MPosX)
-                                MapData_OnePoint_Print(MPosX, MPosY, 2, Pim, Pim, 1, True)
+                                MapData_OnePoint_Print(MPosX, MPosY, 2, Pim, Pim, 1, True, False)
                             Case 1
                                 Pim = mapdata_kabe_tate(now_floor, MPosY, MPosX)
-                                MapData_OnePoint_Print(MPosX, MPosY, 0, Pim, Pim, 0, True)
+                                MapData_OnePoint_Print(MPosX, MPosY, 0, Pim, Pim, 0, True, False)
                                 If MPosY > map_pos_y Then
                                     Pim = mapdata_kabe_tate(now_floor, (MPosY - 1), MPosX)
                                     MapData_OnePoint_Print(MPosX, (MPosY - 1), 0, Pim, Pim, 0, _
@@ -48,7 +48,7 @@ Partial Public Class MainForm
                                 End If
                             Case 2
                                 Pim = mapdata_kabe_yoko(now_floor, MPosY, MPosX)
-                                MapData_OnePoint_Print(MPosX, MPosY, 1, Pim, Pim, 0, True)
+                                MapData_OnePoint_Print(MPosX, MPosY, 1, Pim, Pim, 0, True, False)
                                 If MPosX > map_pos_x Then
                                     Pim = mapdata_kabe_yoko(now_floor, MPosY, (MPosX - 1))
                                     MapData_OnePoint_Print((MPosX - 1), MPosY, 1, Pim, _
@@ -67,10 +67,10 @@ Partial Public Class MainForm
                         Select Case OLD_KabeTypeChk
                             Case 0
                                 Pim = mapdata_yuka(now_floor, OLD_MPosY, OLD_MPosX)
-                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 2, Pim, Pim, 1, True)
+                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 2, Pim, Pim, 1, True, False)
                             Case 1
                                 Pim = mapdata_kabe_tate(now_floor, OLD_MPosY, OLD_MPosX)
-                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 0, Pim, Pim, 0, True)
+                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 0, Pim, Pim, 0, True, False)
                                 If OLD_MPosY > map_pos_y Then
                                     Pim = mapdata_kabe_tate(now_floor, (OLD_MPosY - 1), OLD_MPosX)
                                     MapData_OnePoint_Print(OLD_MPosX, (OLD_MPosY - 1), 0, Pim, Pim, 0, _
@@ -83,7 +83,7 @@ Partial Public Class MainForm
                                 End If
                             Case 2
                                 Pim = mapdata_kabe_yoko(now_floor, OLD_MPosY, OLD_MPosX)
-                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 1, Pim, Pim, 0, True)
+                                MapData_OnePoint_Print(OLD_MPosX, OLD_MPosY, 1, Pim, Pim, 0, True, False)
                                 If OLD_MPosX > map_pos_x Then
                                     Pim = mapdata_kabe_yoko(now_floor, OLD_MPosY, (OLD_MPosX - 1))
                                     MapData_OnePoint_Print((OLD_MPosX - 1), OLD_MPosY, 1, Pim, _

@@ -180,7 +180,7 @@ Public Class MapSettingForm
     Private EndSw As Boolean
     Private OK_Btn_Click_Sw As Boolean
 
-    Private icon_page_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath & "\image\icon\icon_page.png")
+    Private icon_page_img As Bitmap = New Bitmap(My.Application.Info.DirectoryPath & "/image/icon/icon_page.png")
 
     Public Sub New()
         MyBase.New()

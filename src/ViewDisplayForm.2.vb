@@ -567,49 +567,49 @@ Partial Public Class ViewDisplayForm
 
         Front_path_name = "001"
 
-        Type_path = My.Application.Info.DirectoryPath & "\image\view_display\" & Type_path_name.ToString & "\"
-        Front_path = My.Application.Info.DirectoryPath & "\image\view_display\" & Front_path_name & "\"
+        Type_path = My.Application.Info.DirectoryPath & "/image/view_display/" & Type_path_name.ToString & "/"
+        Front_path = My.Application.Info.DirectoryPath & "/image/view_display/" & Front_path_name & "/"
 
         'エラーチェックをしてこなかった
         If MainForm.ViewDisplay_BigSizeSw = 0 Then
             '背景画像読み込み
             Select Case MainForm.ViewDisplay_BackImage_TypeSw
                 Case 1
-                    Back_path = Front_path + "BackImage\B001_big.png"
+                    Back_path = Front_path + "BackImage/B001_big.png"
                     ' New Bitmap(path) throws if the file cannot be loaded, and GDI+ keeps the
                     ' file locked while the bitmap is alive.
                     View_BackImage = New Bitmap(Back_path)
                 Case 2
-                    Back_path = Front_path + "BackImage\B002_big.png"
+                    Back_path = Front_path + "BackImage/B002_big.png"
                     View_BackImage = New Bitmap(Back_path)
                 Case Else
                     ' BigSizeSw 0 uses the _big fixed backgrounds and file-name column 13 for the
                     ' per-type background. The frame comes from column 15.
-                    Back_path = Type_path + "BackImage\" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 13)
+                    Back_path = Type_path + "BackImage/" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 13)
                     View_BackImage = New Bitmap(Back_path)
             End Select
 
             '画像読み込み
-            Back_path = Type_path + "BackImage\" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 15)
+            Back_path = Type_path + "BackImage/" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 15)
             View_FrameImage = New Bitmap(Back_path)
         Else
             '背景画像読み込み
             Select Case MainForm.ViewDisplay_BackImage_TypeSw
                 Case 1
-                    Back_path = Front_path + "BackImage\B001_small.png"
+                    Back_path = Front_path + "BackImage/B001_small.png"
                     View_BackImage = New Bitmap(Back_path)
                 Case 2
-                    Back_path = Front_path + "BackImage\B002_small.png"
+                    Back_path = Front_path + "BackImage/B002_small.png"
                     View_BackImage = New Bitmap(Back_path)
                 Case Else
                     ' Nonzero BigSizeSw uses the _small fixed backgrounds and column 14. The frame
                     ' comes from column 16.
-                    Back_path = Type_path + "BackImage\" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 14)
+                    Back_path = Type_path + "BackImage/" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 14)
                     View_BackImage = New Bitmap(Back_path)
             End Select
 
             '画像読み込み
-            Back_path = Type_path + "BackImage\" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 16)
+            Back_path = Type_path + "BackImage/" + MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 16)
             View_FrameImage = New Bitmap(Back_path)
         End If
 

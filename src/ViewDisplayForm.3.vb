@@ -36,104 +36,104 @@ Partial Public Class ViewDisplayForm
 
 
         Dim ViewDisplayImageFolderName As String
-        ViewDisplayImageFolderName = My.Application.Info.DirectoryPath & "\image\view_display\" & FoladerName.ToString & "\"
+        ViewDisplayImageFolderName = My.Application.Info.DirectoryPath & "/image/view_display/" & FoladerName.ToString & "/"
 
         ' The 256 set loads no images for name indices 2, 3, 6, 9 and 12, and the 128 set none for
         ' index 3, so those fields are not set by this method.
-        Viewkabe_img01_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
-        Viewkabe_img02_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1)) 'ドアを256に変えた
+        Viewkabe_img01_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
+        Viewkabe_img02_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1)) 'ドアを256に変えた
 
-        Viewkabe_img05_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
-        Viewkabe_img06_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
-        Viewkabe_img08_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
-        Viewkabe_img09_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
-        Viewkabe_img11_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
-        Viewkabe_img12_256 = New Bitmap(ViewDisplayImageFolderName & "256\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
+        Viewkabe_img05_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
+        Viewkabe_img06_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
+        Viewkabe_img08_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
+        Viewkabe_img09_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
+        Viewkabe_img11_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
+        Viewkabe_img12_256 = New Bitmap(ViewDisplayImageFolderName & "256/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
 
-        Viewkabe_img01_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
-        Viewkabe_img02_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
-        Viewkabe_img03_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
-        Viewkabe_img05_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
-        Viewkabe_img06_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
-        Viewkabe_img07_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
-        Viewkabe_img08_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
-        Viewkabe_img09_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
-        Viewkabe_img10_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
-        Viewkabe_img11_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
-        Viewkabe_img12_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
-        Viewkabe_img13_128 = New Bitmap(ViewDisplayImageFolderName & "128\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
+        Viewkabe_img01_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
+        Viewkabe_img02_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
+        Viewkabe_img03_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
+        Viewkabe_img05_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
+        Viewkabe_img06_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
+        Viewkabe_img07_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
+        Viewkabe_img08_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
+        Viewkabe_img09_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
+        Viewkabe_img10_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
+        Viewkabe_img11_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
+        Viewkabe_img12_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
+        Viewkabe_img13_128 = New Bitmap(ViewDisplayImageFolderName & "128/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
 
-        Viewkabe_img01_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
-        Viewkabe_img02_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
-        Viewkabe_img03_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
-        Viewkabe_img04_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
-        Viewkabe_img05_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
-        Viewkabe_img06_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
-        Viewkabe_img07_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
-        Viewkabe_img08_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
-        Viewkabe_img09_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
-        Viewkabe_img10_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
-        Viewkabe_img11_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
-        Viewkabe_img12_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
-        Viewkabe_img13_64 = New Bitmap(ViewDisplayImageFolderName & "64\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
+        Viewkabe_img01_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
+        Viewkabe_img02_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
+        Viewkabe_img03_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
+        Viewkabe_img04_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
+        Viewkabe_img05_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
+        Viewkabe_img06_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
+        Viewkabe_img07_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
+        Viewkabe_img08_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
+        Viewkabe_img09_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
+        Viewkabe_img10_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
+        Viewkabe_img11_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
+        Viewkabe_img12_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
+        Viewkabe_img13_64 = New Bitmap(ViewDisplayImageFolderName & "64/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
 
-        Viewkabe_img01_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
-        Viewkabe_img02_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
-        Viewkabe_img03_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
-        Viewkabe_img04_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
-        Viewkabe_img05_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
-        Viewkabe_img06_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
-        Viewkabe_img07_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
-        Viewkabe_img08_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
-        Viewkabe_img09_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
-        Viewkabe_img10_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
-        Viewkabe_img11_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
-        Viewkabe_img12_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
-        Viewkabe_img13_32 = New Bitmap(ViewDisplayImageFolderName & "32\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
+        Viewkabe_img01_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
+        Viewkabe_img02_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
+        Viewkabe_img03_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
+        Viewkabe_img04_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
+        Viewkabe_img05_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
+        Viewkabe_img06_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
+        Viewkabe_img07_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
+        Viewkabe_img08_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
+        Viewkabe_img09_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
+        Viewkabe_img10_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
+        Viewkabe_img11_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
+        Viewkabe_img12_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
+        Viewkabe_img13_32 = New Bitmap(ViewDisplayImageFolderName & "32/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
 
-        Viewkabe_img01_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
-        Viewkabe_img02_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
-        Viewkabe_img03_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
-        Viewkabe_img04_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
-        Viewkabe_img05_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
-        Viewkabe_img06_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
-        Viewkabe_img07_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
-        Viewkabe_img08_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
-        Viewkabe_img09_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
-        Viewkabe_img10_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
-        Viewkabe_img11_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
-        Viewkabe_img12_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
-        Viewkabe_img13_16 = New Bitmap(ViewDisplayImageFolderName & "16\" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
+        Viewkabe_img01_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 0))
+        Viewkabe_img02_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 1))
+        Viewkabe_img03_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 2))
+        Viewkabe_img04_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 3))
+        Viewkabe_img05_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 4))
+        Viewkabe_img06_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 5))
+        Viewkabe_img07_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 6))
+        Viewkabe_img08_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 7))
+        Viewkabe_img09_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 8))
+        Viewkabe_img10_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 9))
+        Viewkabe_img11_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 10))
+        Viewkabe_img12_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 11))
+        Viewkabe_img13_16 = New Bitmap(ViewDisplayImageFolderName & "16/" & MainForm.ViewPartsTypeFileName(MainForm.ViewPartsType, 12))
 
         Map_ViewDisplay_BackImage_FileNameSet()
 
         Try
-            View_object_img_16 = New Bitmap(My.Application.Info.DirectoryPath & "\image\object\" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
+            View_object_img_16 = New Bitmap(My.Application.Info.DirectoryPath & "/image/object/" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
         Catch
             Object_16Err = True
         End Try
         ' The 16 image must be tried before the 32 one: when the 32 folder has no file, the 32
         ' image falls back to the base file, but only if that file loaded.
         Try
-            View_object_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "\image\object\32\" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
+            View_object_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "/image/object/32/" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
         Catch
             Object_32Err = True
             ' The fallback is the base file at its own size; New Bitmap does not scale it to 32.
             If Object_16Err = False Then
-                View_object_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "\image\object\" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
+                View_object_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "/image/object/" & MainForm.PartsTypeFileName(MainForm.PartsType, 3))
             End If
         End Try
         Try
-            View_space_img_16 = New Bitmap(My.Application.Info.DirectoryPath & "\image\space\" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
+            View_space_img_16 = New Bitmap(My.Application.Info.DirectoryPath & "/image/space/" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
         Catch
             space_16Err = True
         End Try
         Try
-            View_space_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "\image\space\32\" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
+            View_space_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "/image/space/32/" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
         Catch
             space_32Err = True
             If space_16Err = False Then
-                View_space_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "\image\space\" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
+                View_space_img_32 = New Bitmap(My.Application.Info.DirectoryPath & "/image/space/" & MainForm.PartsTypeFileName(MainForm.PartsType, 2))
             End If
         End Try
 

@@ -476,7 +476,7 @@ ExitPoint:
         ' frame.
         ViewGrp_ExportBox.Width = ViewScreen_Frame.Width
         ViewGrp_ExportBox.Height = ViewScreen_Frame.Height
-        Dim Tmpfile As String = My.Application.Info.DirectoryPath & "\temp\temp.bmp"
+        Dim Tmpfile As String = My.Application.Info.DirectoryPath & "/temp/temp.bmp"
 
         ViewScreen.Image.Save(Tmpfile, Imaging.ImageFormat.Bmp)
         ' A Bitmap built from a file keeps that file locked until it is disposed, which is why the

@@ -223,8 +223,8 @@ Partial Public Class ViewDisplayForm
     ''' inside the constructor, so a missing icon stops the form from being created. GDI+ keeps the
     ''' file open for as long as the bitmap lives.
     ''' </summary>
-    Dim MessageMark_img As New Bitmap(My.Application.Info.DirectoryPath & "\image\icon\32\MessageMark_forView.png")
-    Dim FocusMark_img As New Bitmap(My.Application.Info.DirectoryPath & "\image\icon\32\FocusMark_forView.png")
+    Dim MessageMark_img As New Bitmap(My.Application.Info.DirectoryPath & "/image/icon/32/MessageMark_forView.png")
+    Dim FocusMark_img As New Bitmap(My.Application.Info.DirectoryPath & "/image/icon/32/FocusMark_forView.png")
 
     ''' <summary>
     ''' The field initializers, including the two icon loads, run before InitializeComponent, so
