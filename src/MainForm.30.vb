@@ -754,6 +754,48 @@ Partial Public Class MainForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The arrows of the key panel move the marker as the arrow keys do. A quick second click raises
+    ''' DoubleClick instead of Click, so both are handled.
+    ''' </summary>
+    Private Sub Key_Up_Click(sender As Object, e As EventArgs) Handles Key_Up.Click, Key_Up.DoubleClick
+        ProcessDialogKey(Keys.Up)
+    End Sub
+    Private Sub Key_Down_Click(sender As Object, e As EventArgs) Handles Key_Down.Click, Key_Down.DoubleClick
+        ProcessDialogKey(Keys.Down)
+    End Sub
+    Private Sub Key_Right_Click(sender As Object, e As EventArgs) Handles Key_Right.Click, Key_Right.DoubleClick
+        ProcessDialogKey(Keys.Right)
+    End Sub
+    Private Sub Key_Left_Click(sender As Object, e As EventArgs) Handles Key_Left.Click, Key_Left.DoubleClick
+        ProcessDialogKey(Keys.Left)
+    End Sub
+
+    '操作パネルの表示(0=表示する 1=表示しない)
+    Private Sub KeyPanel_Sw_DropDownClosed(sender As Object, e As EventArgs) Handles KeyPanel_Sw.DropDownClosed
+        Dim backup As Boolean = Key_Panel_Sw
+        If KeyPanel_Sw.SelectedIndex = 0 Then
+            Key_Panel_Sw = True
+        ElseIf KeyPanel_Sw.SelectedIndex = 1 Then
+            Key_Panel_Sw = False
+        End If
+        If backup <> Key_Panel_Sw Then MainForm_set()
+    End Sub
+
+    '起動時に3D画面を表示する(0=表示する 1=表示しない)
+    Private Sub ViewDisplay_Sw_DropDownClosed(sender As Object, e As EventArgs) Handles ViewDisplay_Sw.DropDownClosed
+        If ViewDisplay_Sw.SelectedIndex = 0 Then
+            ViewDisplayForm_StartOpen_Sw = True
+        ElseIf ViewDisplay_Sw.SelectedIndex = 1 Then
+            ViewDisplayForm_StartOpen_Sw = False
+        End If
+    End Sub
+
+    '3D画面を開く
+    Private Sub ViewDisplayOpen_Click(sender As Object, e As EventArgs) Handles ViewDisplayOpen.Click
+        ViewDisplayForm.Show(Me, ViewDisplay_PosX, ViewDisplay_PosY)
+    End Sub
+
     Private Sub KeyArrow_Set(ByVal sw As Integer)
         Dim DiskArea As Rectangle
         Dim pos_x, pos_y As Long

@@ -336,6 +336,92 @@ Partial Public Class MainForm
 		Floor_Replacement()
 	End Sub
 	
+	'現在のフロアに空のフロアを挿入・現在のフロアを削除
+	
+	''' <summary>
+	''' Sw True inserts an empty floor at now_floor, moving it and the floors above up by one, while
+	''' there is room (Floor_Max). False deletes now_floor, moving the floors above down by one, while
+	''' more than one floor remains. Every per-floor array that the swap moves is shifted.
+	''' </summary>
+	Private Sub Floor_Insert_Delete(ByVal Sw As Boolean)
+		Dim msgboxrtn As Integer
+		Dim FloorText As String = lng_text(text_floor) & (now_floor + 1).ToString
+		If Sw = True Then
+			If map_max_floor >= Floor_Max Then
+				System.Windows.Forms.MessageBox.Show(lng_text(text_floor_insert_4) & (Floor_Max + 1).ToString & lng_text(text_floor_insert_5), lng_text(text_Notice), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
+				Return
+			End If
+			msgboxrtn = System.Windows.Forms.MessageBox.Show(FloorText & lng_text(text_floor_insert_1) & vbCrLf & vbCrLf & FloorText & lng_text(text_floor_insert_2) & vbCrLf & lng_text(text_floor_insert_3), lng_text(text_Notice), System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxDefaultButton.Button2)
+		Else
+			If map_max_floor = 0 Then Return
+			msgboxrtn = System.Windows.Forms.MessageBox.Show(FloorText & lng_text(text_floor_delete_1) & vbCrLf & vbCrLf & FloorText & lng_text(text_floor_delete_2), lng_text(text_Notice), System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question, System.Windows.Forms.MessageBoxDefaultButton.Button2)
+		End If
+		If msgboxrtn = System.Windows.Forms.DialogResult.No Then Return
+		
+		' The floor left empty is the inserted one, or after a delete the vacated top floor.
+		Dim OldMax As Integer = map_max_floor
+		Dim EmptyFloor As Integer = If(Sw, now_floor, OldMax)
+		map_max_floor = If(Sw, OldMax + 1, OldMax - 1)
+		' Array.Copy treats a multidimensional array as one long row, in which each floor is one
+		' block of n entries, so a floor and those above it move as one run.
+		For Each FloorArray As Array In New Array() {mapdata_kabe_tate, mapdata_kabe_yoko, mapdata_yuka, mapdata_Space, mapdata_Object, mapdata_moji, MessageData, MessageDataXY, FloorName, Floor_OutsideFile_Name, FloorCenterCorrection, FloorOffset, Floor_XY_Type}
+			Dim n As Integer = FloorArray.Length \ FloorArray.GetLength(0)
+			If Sw = True Then
+				Array.Copy(FloorArray, now_floor * n, FloorArray, (now_floor + 1) * n, (OldMax - now_floor + 1) * n)
+			Else
+				Array.Copy(FloorArray, (now_floor + 1) * n, FloorArray, now_floor * n, (OldMax - now_floor) * n)
+			End If
+			Array.Clear(FloorArray, EmptyFloor * n, n)
+		Next
+		For yi As Integer = 0 To MapXY_Max + 1
+			For xi As Integer = 0 To MapXY_Max + 1
+				mapdata_moji(EmptyFloor, yi, xi) = ""
+			Next
+		Next
+		For k As Integer = 0 To MessageDataMax
+			MessageData(EmptyFloor, k) = ""
+			MessageDataXY(EmptyFloor, k, 0) = 9999
+			MessageDataXY(EmptyFloor, k, 1) = 9999
+		Next
+		Floor_OutsideFile_Name(EmptyFloor) = "Non"
+		
+		' As in the swap, a name still equal to the default label of its old index is renumbered.
+		Dim DefaultName = Function(fl As Integer) If(set_lng = 1, "Floor " & fl + 1, fl + 1 & "階")
+		For fl As Integer = 0 To Floor_Max
+			If fl = EmptyFloor Then
+				FloorName(fl) = DefaultName(fl)
+			ElseIf fl >= now_floor And fl <= map_max_floor And FloorName(fl) = DefaultName(If(Sw, fl - 1, fl + 1)) Then
+				FloorName(fl) = DefaultName(fl)
+			End If
+		Next
+		
+		' The current position stays on its own floor, and is cleared when that floor is deleted.
+		If Sw = False And NowPos_Floor = now_floor Then
+			NowPos_X = 9999
+			NowPos_Y = 9999
+			NowPos_Floor = 0
+			NowPos_PrintSw = False
+			NowPos_Muki = 0
+		ElseIf NowPos_Floor > now_floor Or (Sw = True And NowPos_Floor = now_floor) Then
+			NowPos_Floor = If(Sw, NowPos_Floor + 1, NowPos_Floor - 1)
+		End If
+		If now_floor > map_max_floor Then now_floor = map_max_floor
+		
+		ControlMode_TypeDefaultSet()
+		MessageIndex_Set()
+		Call FloorChange_After(False)
+		Undo_ini()
+		Undo_input()
+	End Sub
+	
+	Private Sub Floor_Insert_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Floor_Insert_Btn.Click
+		Floor_Insert_Delete(True)
+	End Sub
+	
+	Private Sub Floor_Delete_Btn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Floor_Delete_Btn.Click
+		Floor_Insert_Delete(False)
+	End Sub
+	
 	'現在のフロアのデータをカット
 	
 	Private Sub Floor_Cut_Copy(ByVal Sw As Boolean)
