@@ -131,13 +131,13 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Keeps the trailing backslash: "C:\Maps\a.map" gives "C:\Maps\". With no backslash the result
-    ''' is Nothing.
+    ''' Keeps the trailing separator (\ or /): "C:\Maps\a.map" gives "C:\Maps\". With no separator the
+    ''' result is Nothing.
     ''' </summary>
     Friend Function FileName_Directory_clip(Str As String) As String
         Dim i As Integer
         Try
-            i = Str.LastIndexOf("\")
+            i = Str.LastIndexOfAny({"\"c, "/"c})
             If i = -1 Then
                 Str = Nothing
                 Exit Try
@@ -150,14 +150,14 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' "C:\Maps\a.map" gives "a.map", a path ending in a backslash gives "", and no backslash gives
-    ''' Nothing.
+    ''' "C:\Maps\a.map" gives "a.map", a path ending in a separator (\ or /) gives "", and no separator
+    ''' gives Nothing.
     ''' </summary>
     Friend Function FileName_Filename_clip(Str As String) As String
         Dim i As Integer
         Dim ii As Integer
         Try
-            i = Str.LastIndexOf("\")
+            i = Str.LastIndexOfAny({"\"c, "/"c})
             If i = -1 Then
                 Str = Nothing
                 Exit Try
