@@ -624,7 +624,7 @@ Partial Public Class MainForm
                             Next
 
                             '左右
-                            If X1 > X2 Then
+                            If axis_x = -1 Then
                                 Dim swp As Integer
                                 swp = X1
                                 X1 = X2
