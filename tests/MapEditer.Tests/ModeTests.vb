@@ -54,7 +54,8 @@ Public Class ModeTests
         Assert.Equal(answers.Length, n)
     End Sub
 
-    Private Shared Function Box(result As DialogResult) As Action(Of Form)
+    ''' <summary>An answer for a message box (or the file dialog): closes it with result.</summary>
+    Private Shared Function Reply(result As DialogResult) As Action(Of Form)
         Return Sub(b) b.DialogResult = result
     End Function
 
@@ -64,8 +65,15 @@ Public Class ModeTests
             Select(Function(i) f.MessageData(0, i)).OrderBy(Function(s) s).ToArray()
     End Function
 
-    Private Shared Sub SetLoop(f As MainForm, value As Boolean)
+    ''' <summary>Runs action with the map's loop setting at value, then puts the setting back.</summary>
+    Private Shared Sub WithLoop(f As MainForm, value As Boolean, action As Action)
+        Dim was = f.map_Loop_Type
         f.map_Loop_Type = value
+        Try
+            action()
+        Finally
+            f.map_Loop_Type = was
+        End Try
     End Sub
 
     ' ---------------------------------------------------------------- put and delete
@@ -200,7 +208,7 @@ Public Class ModeTests
                    Ui.ClickMap(f, Ui.CellPoint(f, f.map_max_x - 1, f.map_max_y - 1))
                    Dim m = f.map_max_x
                    Assert.Equal({1, 1, 1, 1}, {CInt(f.mapdata_yuka(0, m - 1, m - 1)), CInt(f.mapdata_yuka(0, m, m)), CInt(f.mapdata_yuka(0, m, m - 1)), CInt(f.mapdata_yuka(0, m - 1, m))})
-                   Assert.Equal({0, 0}, {CInt(f.mapdata_yuka(0, 0, 0)), CInt(f.mapdata_yuka(0, m + 1, m + 1))})
+                   Assert.Equal({0, 0, 0}, {CInt(f.mapdata_yuka(0, 0, 0)), CInt(f.mapdata_yuka(0, m, m + 1)), CInt(f.mapdata_yuka(0, m + 1, m))})
                End Sub)
     End Sub
 
@@ -255,7 +263,7 @@ Public Class ModeTests
                    Ui.Invoke(f, "Message_Input", 9, 9, "外側")
                    Ui.SelectMode(f, 1)
                    TwoClicks(f, Ui.CellPoint(f, 5, 5), Ui.CellPoint(f, 2, 2))
-                   Dim offered = -1
+                   Dim offered = -1, saved = {f.ExportSw, f.Export_MapRangeOnOffSw}, type = f.Export_Type_BackUp
                    AnswerEach(Sub() Ui.Raise(f.ExportBtn, "Click"),
                               Sub(d)
                                   Dim e = DirectCast(d, FileExportForm)
@@ -265,12 +273,13 @@ Public Class ModeTests
                                   e.HDD_Save_Btn.PerformClick()
                                   e.btnCancel.PerformClick()
                               End Sub,
-                              Box(DialogResult.Cancel))
+                              Reply(DialogResult.Cancel))
                    Assert.Equal(1, offered)
                    Assert.Equal({2, 2, 5, 5}, {f.ExportMapArea_X, f.ExportMapArea_Y, f.ExportMapArea_X2, f.ExportMapArea_Y2})
                    Assert.Equal(0, f.now_StartOrEnd_State)
                    ' What the save does once its file dialog is answered with a name.
                    Ui.Invoke(f, "Message_TextFile_Output", "迷宮", file, f.now_floor, f.now_floor)
+                   f.ExportSw = saved(0) : f.Export_MapRangeOnOffSw = saved(1) : f.Export_Type_BackUp = type
                End Sub)
         Dim text = IO.File.ReadAllText(file, System.Text.Encoding.GetEncoding("Shift-JIS"))
         Assert.Contains("内側", text)
@@ -354,12 +363,10 @@ Public Class ModeTests
                    PickPart(f, 0, 0)
                    Ui.SelectMode(f, 5)
                    TwoClicks(f, WallPoint(f, 4, 3, "R"), WallPoint(f, 2, 1, "L"))
-                   For x = 2 To 4
-                       Assert.Equal({1, 0, 0, 1}, {1, 2, 3, 4}.Select(Function(y) CInt(f.mapdata_kabe_yoko(0, y, x))))
-                   Next
-                   For y = 1 To 3
-                       Assert.Equal({1, 0, 0, 1}, {2, 3, 4, 5}.Select(Function(x) CInt(f.mapdata_kabe_tate(0, y, x))))
-                   Next
+                   Dim yoko = From x In {2, 3, 4} Select String.Concat({1, 2, 3, 4}.Select(Function(y) f.mapdata_kabe_yoko(0, y, x)))
+                   Dim tate = From y In {1, 2, 3} Select String.Concat({2, 3, 4, 5}.Select(Function(x) f.mapdata_kabe_tate(0, y, x)))
+                   Assert.Equal({"1001", "1001", "1001"}, yoko.ToArray())
+                   Assert.Equal({"1001", "1001", "1001"}, tate.ToArray())
                    Assert.Equal({0, 0}, {CInt(f.mapdata_kabe_tate(0, 4, 2)), CInt(f.mapdata_kabe_yoko(0, 1, 5))})
                End Sub)
     End Sub
@@ -385,25 +392,23 @@ Public Class ModeTests
         Ui.Run(Sub()
                    Dim f = Ui.NewMap()
                    Dim m = f.map_max_x
-                   Try
-                       PickPart(f, 0, 0)
-                       Ui.SelectMode(f, 0)
-                       SetLoop(f, True)
-                       Ui.ClickMap(f, WallPoint(f, m, 3, "R"))
-                       Ui.ClickMap(f, WallPoint(f, 4, 0, "T"))
-                       Assert.Equal({1, 1}, {CInt(f.mapdata_kabe_tate(0, 3, m + 1)), CInt(f.mapdata_kabe_tate(0, 3, 0))})
-                       Assert.Equal({1, 1}, {CInt(f.mapdata_kabe_yoko(0, 0, 4)), CInt(f.mapdata_kabe_yoko(0, f.map_max_y + 1, 4))})
-                       Ui.ClickMap(f, WallPoint(f, 0, 3, "L"), MouseButtons.Right)
-                       Assert.Equal({0, 0}, {CInt(f.mapdata_kabe_tate(0, 3, m + 1)), CInt(f.mapdata_kabe_tate(0, 3, 0))})
-
-                       SetLoop(f, False)
-                       Ui.ClickMap(f, WallPoint(f, m, 5, "R"))
-                       Ui.ClickMap(f, WallPoint(f, 6, f.map_max_y, "B"))
-                       Assert.Equal({1, 0}, {CInt(f.mapdata_kabe_tate(0, 5, m + 1)), CInt(f.mapdata_kabe_tate(0, 5, 0))})
-                       Assert.Equal({1, 0}, {CInt(f.mapdata_kabe_yoko(0, f.map_max_y + 1, 6)), CInt(f.mapdata_kabe_yoko(0, 0, 6))})
-                   Finally
-                       SetLoop(f, True)
-                   End Try
+                   PickPart(f, 0, 0)
+                   Ui.SelectMode(f, 0)
+                   WithLoop(f, True, Sub()
+                                         Ui.ClickMap(f, WallPoint(f, m, 3, "R"))
+                                         Ui.ClickMap(f, WallPoint(f, 4, 0, "T"))
+                                         Ui.ClickMap(f, WallPoint(f, m, 7, "R"))
+                                         Ui.ClickMap(f, WallPoint(f, 0, 7, "L"), MouseButtons.Right)
+                                     End Sub)
+                   Assert.Equal({1, 1}, {CInt(f.mapdata_kabe_tate(0, 3, m + 1)), CInt(f.mapdata_kabe_tate(0, 3, 0))})
+                   Assert.Equal({0, 0}, {CInt(f.mapdata_kabe_tate(0, 7, m + 1)), CInt(f.mapdata_kabe_tate(0, 7, 0))})
+                   Assert.Equal({1, 1}, {CInt(f.mapdata_kabe_yoko(0, 0, 4)), CInt(f.mapdata_kabe_yoko(0, f.map_max_y + 1, 4))})
+                   WithLoop(f, False, Sub()
+                                          Ui.ClickMap(f, WallPoint(f, m, 5, "R"))
+                                          Ui.ClickMap(f, WallPoint(f, 6, f.map_max_y, "B"))
+                                      End Sub)
+                   Assert.Equal({1, 0}, {CInt(f.mapdata_kabe_tate(0, 5, m + 1)), CInt(f.mapdata_kabe_tate(0, 5, 0))})
+                   Assert.Equal({1, 0}, {CInt(f.mapdata_kabe_yoko(0, f.map_max_y + 1, 6)), CInt(f.mapdata_kabe_yoko(0, 0, 6))})
                End Sub)
     End Sub
 
@@ -416,11 +421,13 @@ Public Class ModeTests
                    Dim m = f.map_max_x
                    f.mapdata_yuka(0, 4, 3) = 1 : f.mapdata_yuka(0, 5, m) = 2 : f.mapdata_kabe_tate(0, 4, 3) = 1
                    Ui.Invoke(f, "Message_Input", m, 5, "端")
-                   Ui.SelectMode(f, 6)
                    Dim p As New Point(f.MapScreen.Width * 5 \ 6, f.MapScreen.Height \ 2)
-                   Ui.Raise(f.MapScreen, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
-                   Assert.Equal(6, f.MapScreenNEWS)
-                   Ui.ClickMap(f, p)
+                   WithLoop(f, True, Sub()
+                                         Ui.SelectMode(f, 6)
+                                         Ui.Raise(f.MapScreen, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+                                         Assert.Equal(6, f.MapScreenNEWS)
+                                         Ui.ClickMap(f, p)
+                                     End Sub)
                    Assert.Equal({0, 1, 2, 1}, {CInt(f.mapdata_yuka(0, 4, 3)), CInt(f.mapdata_yuka(0, 4, 4)), CInt(f.mapdata_yuka(0, 5, 0)), CInt(f.mapdata_kabe_tate(0, 4, 4))})
                    Assert.Equal({"端"}, MessagesAt(f, 0, 5))
                    Assert.Equal({0, 1}, {f.MessageIndex(0, 5, m), f.MessageIndex(0, 5, 0)})
@@ -433,10 +440,12 @@ Public Class ModeTests
                    Dim f = Ui.NewMap()
                    Dim m = f.map_max_y
                    f.mapdata_kabe_yoko(0, 0, 5) = 1 : f.mapdata_kabe_yoko(0, m + 1, 5) = 1 : f.mapdata_kabe_yoko(0, 1, 6) = 1
-                   Ui.SelectMode(f, 6)
                    Dim p As New Point(f.MapScreen.Width \ 2, f.MapScreen.Height \ 6)
-                   Ui.Raise(f.MapScreen, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
-                   Ui.ClickMap(f, p)
+                   WithLoop(f, True, Sub()
+                                         Ui.SelectMode(f, 6)
+                                         Ui.Raise(f.MapScreen, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, p.X, p.Y, 0))
+                                         Ui.ClickMap(f, p)
+                                     End Sub)
                    Assert.Equal({1, 0, 0}, {CInt(f.mapdata_kabe_yoko(0, m, 5)), CInt(f.mapdata_kabe_yoko(0, 0, 5)), CInt(f.mapdata_kabe_yoko(0, m + 1, 5))})
                    Assert.Equal({1, 1, 0}, {CInt(f.mapdata_kabe_yoko(0, 0, 6)), CInt(f.mapdata_kabe_yoko(0, m + 1, 6)), CInt(f.mapdata_kabe_yoko(0, 1, 6))})
                End Sub)
@@ -446,16 +455,14 @@ Public Class ModeTests
     Public Sub ShiftModeOnNonLoopingMapAsksFirstAndNoKeepsOldMode()
         Ui.Run(Sub()
                    Dim f = Ui.NewMap()
-                   Try
-                       SetLoop(f, False)
-                       Dim texts = Ui.AnswerBoxes(DialogResult.No, Sub() Ui.SelectMode(f, 6))
-                       Assert.Single(texts)
-                       Assert.Equal(0, CInt(Ui.Invoke(f, "now_ControlMode")))
-                       Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.SelectMode(f, 6))
-                       Assert.Equal(6, CInt(Ui.Invoke(f, "now_ControlMode")))
-                   Finally
-                       SetLoop(f, True)
-                   End Try
+                   Dim modes As New List(Of Integer)
+                   WithLoop(f, False, Sub()
+                                          Assert.Single(Ui.AnswerBoxes(DialogResult.No, Sub() Ui.SelectMode(f, 6)))
+                                          modes.Add(CInt(Ui.Invoke(f, "now_ControlMode")))
+                                          Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.SelectMode(f, 6))
+                                          modes.Add(CInt(Ui.Invoke(f, "now_ControlMode")))
+                                      End Sub)
+                   Assert.Equal({0, 6}, modes)
                End Sub)
     End Sub
 
@@ -483,11 +490,11 @@ Public Class ModeTests
                    Dim entered = {"A,B", " 扉x", "abc"}
                    Dim old As String = Nothing
                    For i = 0 To 2
-                       Dim s = entered(i)
+                       Dim s = entered(i), cell = Ui.CellPoint(f, i, 1)
                        Ui.Answer(Of InputMojiForm)(Sub(d)
                                                         d.InputMoji.Text = s
                                                         d.btnOK.PerformClick()
-                                                    End Sub, Sub() Ui.ClickMap(f, Ui.CellPoint(f, i, 1)))
+                                                    End Sub, Sub() Ui.ClickMap(f, cell))
                    Next
                    Assert.Equal({"A", "扉", "ab"}, {f.mapdata_moji(0, 1, 0), f.mapdata_moji(0, 1, 1), f.mapdata_moji(0, 1, 2)})
                    Ui.Answer(Of InputMojiForm)(Sub(d)
@@ -580,10 +587,31 @@ Public Class ModeTests
                                   l.MsgListBox.SelectedIndex = 0
                                   l.btnDelete.PerformClick()
                               End Sub,
-                              Box(DialogResult.No), Box(DialogResult.Yes), Box(DialogResult.Yes))
+                              Reply(DialogResult.No), Reply(DialogResult.Yes), Reply(DialogResult.Yes))
                    Assert.Equal({2, 1}, counts)
                    Assert.Equal(0, f.MessageIndex(0, 4, 3))
                    Assert.Empty(MessagesAt(f, 3, 4))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FullFloorRefusesNewMessageOnEmptyCellAndInList()
+        Ui.Run(Sub()
+                   Dim f = Ui.NewMap()
+                   Ui.Invoke(f, "Message_Input", 3, 4, "一")
+                   For i = 1 To f.MessageDataMax
+                       f.MessageDataXY(0, i, 0) = 15 : f.MessageDataXY(0, i, 1) = 15 : f.MessageData(0, i) = "満"
+                   Next
+                   f.MessageIndex_Set()
+                   Ui.SelectMode(f, 7)
+                   Assert.Single(Ui.AnswerBoxes(DialogResult.OK, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 6, 6))))
+                   AnswerEach(Sub() Ui.ClickMap(f, Ui.CellPoint(f, 3, 4)),
+                              Sub(d)
+                                  DirectCast(d, MsgListForm).btnOK.PerformClick()
+                                  DirectCast(d, MsgListForm).btnCancel.PerformClick()
+                              End Sub,
+                              Reply(DialogResult.OK))
+                   Assert.Equal({0, 1}, {f.MessageIndex(0, 6, 6), f.MessageIndex(0, 4, 3)})
                End Sub)
     End Sub
 End Class
