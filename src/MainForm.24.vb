@@ -593,8 +593,8 @@ Partial Public Class MainForm
                             ' 9999 marks an unused message slot. Such slots keep 9999 instead of
                             ' being moved.
                             If MessageDataXY(now_floor, jj, 0) <> 9999 Then
-                                ' With map_max_x = 9, a mark stored as (3, 7) becomes (2, 3).
-                                MessageXYData(jj, 0) = map_max_x - MessageDataXY(now_floor, jj, 1)
+                                ' With map_max_y = 9, a mark stored as (3, 7) becomes (2, 3).
+                                MessageXYData(jj, 0) = map_max_y - MessageDataXY(now_floor, jj, 1)
                                 MessageXYData(jj, 1) = MessageDataXY(now_floor, jj, 0)
                             Else
                                 MessageXYData(jj, 0) = 9999
@@ -660,9 +660,9 @@ Partial Public Class MainForm
                 For jj = 0 To MessageDataMax
 
                     If MessageDataXY(now_floor, jj, 0) <> 9999 Then
-                        ' With map_max_y = 9, a mark stored as (3, 7) becomes (7, 6).
+                        ' With map_max_x = 9, a mark stored as (3, 7) becomes (7, 6).
                         MessageXYData(jj, 0) = MessageDataXY(now_floor, jj, 1)
-                        MessageXYData(jj, 1) = map_max_y - MessageDataXY(now_floor, jj, 0)
+                        MessageXYData(jj, 1) = map_max_x - MessageDataXY(now_floor, jj, 0)
                     Else
                         MessageXYData(jj, 0) = 9999
                         MessageXYData(jj, 1) = 9999

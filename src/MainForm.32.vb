@@ -272,8 +272,8 @@ Partial Public Class MainForm
                 FloorCenterCorrection(now_floor, 0) = CenterCorrection_Set_X
                 FloorCenterCorrection(now_floor, 1) = CenterCorrection_Set_Y
 
-                map_XY_Type = True
-                map_XY_Type_Center = True
+                Default_map_XY_Type = True
+                Default_map_XY_Type_Center = True
                 MainForm_set()
             End If
         End If

@@ -526,12 +526,12 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Drops slot 0 by moving slots 1 to Undo_kaisu - 1 down one place. Slot Undo_kaisu - 1 keeps
-    ''' its old contents, so the same data also sits in Undo_kaisu - 2, and slot Undo_kaisu is never
-    ''' touched. Only cells within the current map size are moved.
+    ''' Drops slot 0 by moving slots 1 to Undo_kaisu down one place. Slot Undo_kaisu keeps its old
+    ''' contents, which lie past the slots still held. Only cells within the current map size are
+    ''' moved.
     ''' </summary>
     Private Sub Undo_AllReturn()        '「元に戻す」項目を一つ前に持っていく
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x + 1
                     Undo_mapdata_kabe_tate(z, y, x) = Undo_mapdata_kabe_tate(z + 1, y, x)
@@ -539,7 +539,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y + 1
                 For x = 0 To map_max_x
                     Undo_mapdata_kabe_yoko(z, y, x) = Undo_mapdata_kabe_yoko(z + 1, y, x)
@@ -547,7 +547,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x
                     Undo_mapdata_yuka(z, y, x) = Undo_mapdata_yuka(z + 1, y, x)
@@ -555,7 +555,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x
                     Undo_mapdata_Space(z, y, x) = Undo_mapdata_Space(z + 1, y, x)
@@ -563,7 +563,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x
                     Undo_mapdata_Object(z, y, x) = Undo_mapdata_Object(z + 1, y, x)
@@ -571,7 +571,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x
                     Undo_mapdata_moji(z, y, x) = Undo_mapdata_moji(z + 1, y, x)
@@ -579,7 +579,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For x = 0 To MessageDataMax
                 Undo_MessageData(z, x) = Undo_MessageData(z + 1, x)
                 Undo_MessageDataXY(z, x, 0) = Undo_MessageDataXY(z + 1, x, 0)
@@ -587,7 +587,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For z = 0 To Undo_kaisu - 2
+        For z = 0 To Undo_kaisu - 1
             For y = 0 To map_max_y
                 For x = 0 To map_max_x
                     Undo_MessageIndex(z, y, x) = Undo_MessageIndex(z + 1, y, x)
@@ -595,7 +595,7 @@ Partial Public Class MainForm
             Next
         Next
 
-        For x = 0 To Undo_kaisu - 2
+        For x = 0 To Undo_kaisu - 1
             Undo_EditFloor(x) = Undo_EditFloor(x + 1)
         Next
 
