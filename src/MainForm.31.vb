@@ -313,11 +313,13 @@ Partial Public Class MainForm
 			
 			' SetNum_0 holds the floor that was open before the dialog, so the editing view keeps
 			' showing the same data after the swap. When that floor took no part in the swap,
-			' now_floor is left as it was.
+			' it is shown again, whichever floor the dialog showed last.
 			If FloorReplacement_SetNum_0 = FloorReplacement_SetNum_1 Then
 				now_floor = FloorReplacement_SetNum_2
 			ElseIf FloorReplacement_SetNum_0 = FloorReplacement_SetNum_2 Then 
 				now_floor = FloorReplacement_SetNum_1
+			Else
+				now_floor = FloorReplacement_SetNum_0
 			End If
 			
 			ControlMode_TypeDefaultSet()

@@ -240,10 +240,12 @@ Public Class EditTests
     End Sub
 
     <Fact>
-    Public Sub SwapRenumbersDefaultNamesAndKeepsCustomOnes()
+    Public Sub SwapOfTwoOtherFloorsKeepsTheOpenFloorAndRenumbersDefaultNames()
         OnNewMap(10, Sub(f)
                          f.FloorName(3) = "宝物庫"
                          TwoFloors(2, 4, DialogResult.Yes, Sub() f.Floor_Replacement_Btn.PerformClick())
+                         Assert.Equal(0, f.now_floor)
+                         Assert.Equal("1階", f.FloorName_Text.Text)
                          Assert.Equal("宝物庫", f.FloorName(1))
                          Assert.Equal("4階", f.FloorName(3))
                      End Sub)
