@@ -12,6 +12,7 @@ Public Class EditTests
                        test(f)
                    Finally
                        f.map_max_floor = keep
+                       PickPart(f, "ItemList_KabeX", 0)
                        Ui.NewMap()
                        GoFloor(f, 0)
                    End Try
@@ -53,10 +54,10 @@ Public Class EditTests
         f.NowPos_X = x : f.NowPos_Y = y : f.NowPos_Floor = floor : f.NowPos_Muki = muki : f.NowPos_PrintSw = True
     End Sub
 
-    ''' <summary>Picks the floor part shown second in the parts list, as the user clicks it.</summary>
-    Private Shared Sub PickFloorPart(f As MainForm)
+    ''' <summary>Picks a part in the parts list (column field ItemList_KabeX, ItemList_YukaX...), as the user clicks it.</summary>
+    Private Shared Sub PickPart(f As MainForm, column As String, row As Integer)
         Dim list = Ui.Invoke(f, "ItemList")
-        Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(Ui.Invoke(f, "ItemList_YukaX")) + 8, CInt(Ui.Invoke(f, "ItemList_PrintY")(1)) + 8, 0)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(Ui.Invoke(f, column)) + 8, CInt(Ui.Invoke(f, "ItemList_PrintY")(row)) + 8, 0)
         Ui.Raise(list, "MouseMove", e)
         Ui.Raise(list, "MouseDown", e)
     End Sub
@@ -76,7 +77,7 @@ Public Class EditTests
     Public Sub UndoTakesBackAPutAndRedoPutsItAgain()
         OnNewMap(10, Sub(f)
                          Ui.SelectMode(f, 0)
-                         PickFloorPart(f)
+                         PickPart(f, "ItemList_YukaX", 1)
                          Dim before = Floors(f)(0)
                          Ui.ClickMap(f, Ui.CellPoint(f, 3, 3))
                          Dim after = Floors(f)(0)
@@ -93,7 +94,7 @@ Public Class EditTests
         OnNewMap(10, Sub(f)
                          Assert.False(f.取り消しToolStripMenuItem.Enabled)
                          Ui.SelectMode(f, 0)
-                         PickFloorPart(f)
+                         PickPart(f, "ItemList_YukaX", 1)
                          Dim blank = Floors(f)(0)
                          Ui.ClickMap(f, Ui.CellPoint(f, 2, 2))
                          Dim one = Floors(f)(0)
@@ -115,7 +116,7 @@ Public Class EditTests
         OnNewMap(10, Sub(f)
                          Ui.Raise(Ui.Invoke(f, "FloorPlus_btn"), "Click")
                          Ui.SelectMode(f, 0)
-                         PickFloorPart(f)
+                         PickPart(f, "ItemList_YukaX", 1)
                          Dim blank = Floors(f)(1)
                          Ui.ClickMap(f, Ui.CellPoint(f, 3, 3))
                          Dim put = Floors(f)(1)
@@ -135,7 +136,7 @@ Public Class EditTests
                          Dim plus = Ui.Invoke(f, "FloorPlus_btn"), minus = Ui.Invoke(f, "FloorMinus_btn")
                          Ui.Raise(plus, "Click")
                          Ui.SelectMode(f, 0)
-                         PickFloorPart(f)
+                         PickPart(f, "ItemList_YukaX", 1)
                          For i = 0 To 15
                              Ui.ClickMap(f, Ui.CellPoint(f, i Mod 8, i \ 8))
                          Next
