@@ -45,7 +45,6 @@ Partial Public Class MainForm
 		Dim loadFloor_XY_Type(Floor_Max) As Integer
 
 		Dim i, ix, iy As Integer
-		Dim iii, iix, iiy As Integer
 		Dim load_MapData_Sw As Boolean
 		Dim loadMapBasePointType As Boolean
 		Dim loadFloorBorderType As Boolean
@@ -796,10 +795,10 @@ Partial Public Class MainForm
 
 			'文字マップデータの読み込み [Floor1Moji]
 			Dim loadset_roopsw As Boolean = False
-			' The cell-text section is optional. If its first line is MapOutsideFile, the editor's
-			' mapdata_moji is cleared at once, even if the load fails later. That line is then
-			' reused by the MapOutsideFile check. loadset_roopsw2 limits the name check to the
-			' first line read.
+			' The cell-text section is optional. If its first line is MapOutsideFile, the file has
+			' no cell texts: map_moji stays empty, and the editor's texts are replaced by it only
+			' once the whole file has loaded. That line is then reused by the MapOutsideFile check.
+			' loadset_roopsw2 limits the name check to the first line read.
 			Dim loadset_roopsw2 As Boolean = False
 			For ix = 0 To load_Floor
 				For iy = 0 To load_SizeY
@@ -810,13 +809,6 @@ Partial Public Class MainForm
 					End If
 					If Text_data = "MapOutsideFile" Then
 						loadset_roopsw = True
-						For iii = 0 To Floor_Max
-							For iix = 0 To (MapXY_Max + 1)
-								For iiy = 0 To (MapXY_Max + 1)
-									mapdata_moji(iii, iix, iiy) = ""
-								Next iiy
-							Next iix
-						Next iii
 						Exit For
 					End If
 
@@ -871,14 +863,10 @@ Partial Public Class MainForm
 				If File_data Is Nothing Then
 					GoTo ERR_JUMP
 				Else
-					If File_data <> "" Then
-						' A path starting with "\" is taken as relative to the application folder.
-						' An empty map-level path is kept as empty.
-						If File_data.Substring(0, 1) = "\" Then
-							File_data = My.Application.Info.DirectoryPath & File_data
-						End If
-					End If
-					load_OutsideFileName = File_data
+					' A path starting with "\" ("/" under Mono) is taken as relative to the
+					' application folder; see OutSideFilePath_FullName. An empty map-level path is
+					' kept as empty.
+					load_OutsideFileName = OutSideFilePath_FullName(File_data)
 				End If
 			Else
 				GoTo ERR_JUMP
@@ -904,10 +892,7 @@ Partial Public Class MainForm
 						If File_data = "" Then
 							File_data = "Non"
 						End If
-						If File_data.Substring(0, 1) = "\" Then
-							File_data = My.Application.Info.DirectoryPath & File_data
-						End If
-						load_Floor_OutsideFileName(ix) = File_data
+						load_Floor_OutsideFileName(ix) = OutSideFilePath_FullName(File_data)
 					End If
 				Else
 					GoTo ERR_JUMP
@@ -1305,8 +1290,8 @@ ERR_JUMP2:
 
 		'MAPデータ以外の後処理------------------------------------------------
 		MapData_AllErases()
-		' Editor state is replaced only from here on, after the file has been fully parsed. The
-		' one exception is the cell-text clear done during parsing.
+		' Editor state is replaced only from here on, after the file has been fully parsed, so a
+		' rejected file leaves the map as it was.
 		MapName = load_MapName
 
 		'マップデータをから現在のマップデータへ

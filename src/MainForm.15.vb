@@ -198,7 +198,9 @@ Partial Public Class MainForm
         Try
             ' The first dName.Length characters are dropped: with the application folder C:\App
             ' and DirName "\MapData\", "C:\App\MapData\a.map" gives "a.map". If dName is not
-            ' found, the result is Nothing.
+            ' found, the result is Nothing. Under Mono the folders in Str are split by "/", so
+            ' DirName "\html\" is looked for as "/html/" too.
+            If Str.IndexOf(dName) = -1 Then dName = My.Application.Info.DirectoryPath & DirName.Replace("\", "/")
             If Str.IndexOf(dName) = -1 Then
                 Str = Nothing
                 Exit Try
@@ -210,6 +212,22 @@ Partial Public Class MainForm
         Catch
             Str = Nothing
         End Try
+        Return Str
+    End Function
+
+    ''' <summary>
+    ''' Undoes OutSideFilePath_FileName_clip(Str, ""): a path kept relative to the application folder
+    ''' starts with that folder's separator, "\" on Windows and "/" under Mono. "\..." is always
+    ''' relative; "/..." only when the file is found under the application folder and not as written,
+    ''' since it may also be a full Unix path.
+    ''' </summary>
+    Friend Function OutSideFilePath_FullName(ByVal Str As String) As String
+        If Str = "" Then Return Str
+        If Str.StartsWith("\") Then Return My.Application.Info.DirectoryPath & Str
+        If Str.StartsWith("/") AndAlso Not System.IO.File.Exists(Str) AndAlso
+           System.IO.File.Exists(My.Application.Info.DirectoryPath & Str) Then
+            Return My.Application.Info.DirectoryPath & Str
+        End If
         Return Str
     End Function
 

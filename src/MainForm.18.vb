@@ -19,7 +19,6 @@ Partial Public Class MainForm
         Dim strFileDData As String
         Dim strFileDNamex As String
         Dim strFileLengthSerch As String
-        Dim strFilePath As String
         Dim iy As Integer
         Dim ix As Integer
         Dim ij As Integer
@@ -459,14 +458,9 @@ Partial Public Class MainForm
                 If strFileDData Is Nothing Then Return False
                 ' A path that starts with a backslash is taken as relative to the program folder.
                 ' For example, "\maps\a.map" becomes the program folder followed by "\maps\a.map".
-                ' Other paths are kept as written. The test for "" keeps Substring from failing on
-                ' empty text.
-                If strFileDData <> "" Then
-                    strFilePath = strFileDData.Substring(0, 1)
-                    If strFilePath = "\" Then
-                        strFileDData = My.Application.Info.DirectoryPath & strFileDData
-                    End If
-                End If
+                ' Under Mono the saved relative path starts with "/" instead; see
+                ' OutSideFilePath_FullName. Other paths are kept as written.
+                strFileDData = OutSideFilePath_FullName(strFileDData)
                 EditerStart_MapPath_dat = strFileDData
 
                 strFileDat = sr.ReadLine
@@ -779,13 +773,8 @@ Partial Public Class MainForm
                 If (strFileDName Is Nothing) Or (strFileDName <> "External style sheet FileName") Then Return False
                 strFileDData = FileData_Data_clip(strFileDat, False)
                 If strFileDData Is Nothing Then Return False
-                ' The style sheet name follows the same leading-backslash rule as the map path.
-                If strFileDData <> "" Then
-                    strFilePath = strFileDData.Substring(0, 1)
-                    If strFilePath = "\" Then
-                        strFileDData = My.Application.Info.DirectoryPath & strFileDData
-                    End If
-                End If
+                ' The style sheet name follows the same leading-separator rule as the map path.
+                strFileDData = OutSideFilePath_FullName(strFileDData)
                 ExportExternalStyleSheet_FileName = strFileDData
             End If
 
