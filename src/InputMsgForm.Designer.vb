@@ -24,28 +24,38 @@ Partial Class InputMsgForm
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(InputMsgForm))
         Me.InputMsg = New System.Windows.Forms.TextBox()
+        Me.Panel = New System.Windows.Forms.Panel()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.btnOK = New System.Windows.Forms.Button()
+        Me.Panel.SuspendLayout()
         Me.SuspendLayout()
         '
         'InputMsg
         '
-        Me.InputMsg.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-            Or System.Windows.Forms.AnchorStyles.Left) _
-            Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.InputMsg.AcceptsReturn = True
-        Me.InputMsg.Location = New System.Drawing.Point(12, 12)
+        Me.InputMsg.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.InputMsg.Location = New System.Drawing.Point(0, 0)
         Me.InputMsg.Multiline = True
         Me.InputMsg.Name = "InputMsg"
         Me.InputMsg.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.InputMsg.Size = New System.Drawing.Size(560, 309)
+        Me.InputMsg.Size = New System.Drawing.Size(584, 327)
         Me.InputMsg.TabIndex = 0
+        '
+        'Panel
+        '
+        Me.Panel.Controls.Add(Me.btnCancel)
+        Me.Panel.Controls.Add(Me.btnOK)
+        Me.Panel.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.Panel.Location = New System.Drawing.Point(0, 327)
+        Me.Panel.Name = "Panel"
+        Me.Panel.Size = New System.Drawing.Size(584, 35)
+        Me.Panel.TabIndex = 1
         '
         'btnCancel
         '
-        Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Location = New System.Drawing.Point(497, 327)
+        Me.btnCancel.Location = New System.Drawing.Point(497, 6)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(75, 23)
         Me.btnCancel.TabIndex = 2
@@ -54,9 +64,9 @@ Partial Class InputMsgForm
         '
         'btnOK
         '
-        Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.btnOK.Location = New System.Drawing.Point(416, 327)
+        Me.btnOK.Location = New System.Drawing.Point(416, 6)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(75, 23)
         Me.btnOK.TabIndex = 1
@@ -70,18 +80,19 @@ Partial Class InputMsgForm
         Me.CancelButton = Me.btnCancel
         Me.ClientSize = New System.Drawing.Size(584, 362)
         Me.Controls.Add(Me.InputMsg)
-        Me.Controls.Add(Me.btnCancel)
-        Me.Controls.Add(Me.btnOK)
+        Me.Controls.Add(Me.Panel)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "InputMsgForm"
         Me.Text = "メッセージ入力"
+        Me.Panel.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
     Friend WithEvents InputMsg As System.Windows.Forms.TextBox
+    Friend WithEvents Panel As System.Windows.Forms.Panel
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents btnOK As System.Windows.Forms.Button
 End Class
