@@ -2,7 +2,7 @@ Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
     Private Sub ViewGrp_Sw_DropDownClosed(sender As Object, e As EventArgs) Handles ViewGrp_Sw.DropDownClosed
-        If ViewGrp_HtmlOutPutSw = True Then
+        If ViewGrp_Sw.SelectedIndex = 1 Then
             ViewGrp_HtmlOutPutSw = False
         Else
             ViewGrp_HtmlOutPutSw = True
