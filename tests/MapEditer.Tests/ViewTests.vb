@@ -98,6 +98,7 @@ Public Class ViewTests
     Public Sub CtrlFunctionKeyStoresThePartAndTheKeyRecallsIt()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
+            Dim old = {f.FunctionKey_PartsNum(2), f.FunctionKey_PartsType(2)}
             Try
                 PickPart(f, 3, 4)
                 Ui.Raise(f, "KeyDown", New KeyEventArgs(Keys.F3 Or Keys.Control))
@@ -109,7 +110,7 @@ Public Class ViewTests
                 Assert.Equal(0, Field(f, "now_ItemModeList_Page"))
                 Assert.Equal(4, f.ItemList_SelectPartsPrintPos)
             Finally
-                f.FunctionKey_PartsNum(2) = -1 : f.FunctionKey_PartsType(2) = -1
+                f.FunctionKey_PartsNum(2) = old(0) : f.FunctionKey_PartsType(2) = old(1)
             End Try
         End Sub)
     End Sub
@@ -119,6 +120,8 @@ Public Class ViewTests
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
             Dim slot5 As New MouseEventArgs(MouseButtons.Left, 1, 5 * 27 + f.mapyohaku_l + 8, 24, 0)
+            Dim old = {f.FunctionKey_PartsNum(5), f.FunctionKey_PartsType(5)}
+            f.FunctionKey_PartsNum(5) = -1
             Try
                 PickPart(f, 1, 2)
                 Ui.Raise(f.FunctionKey_PartsList, "MouseClick", slot5)
@@ -132,7 +135,7 @@ Public Class ViewTests
                 Assert.Single(Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.Raise(f.FunctionKey_PartsList, "MouseClick", right)))
                 Assert.Equal({-1, -1}, {f.FunctionKey_PartsNum(5), f.FunctionKey_PartsType(5)})
             Finally
-                f.FunctionKey_PartsNum(5) = -1 : f.FunctionKey_PartsType(5) = -1
+                f.FunctionKey_PartsNum(5) = old(0) : f.FunctionKey_PartsType(5) = old(1)
             End Try
         End Sub)
     End Sub
@@ -141,6 +144,7 @@ Public Class ViewTests
     Public Sub PaletteEntriesAreRearrangedAndPutBackToStandard()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
+            Dim order = f.Print_ItemList_Kabe.ToArray()
             Try
                 PickPart(f, 0, 0)
                 Dim first = f.Print_ItemList_Kabe(0), second = f.Print_ItemList_Kabe(1)
@@ -165,9 +169,7 @@ Public Class ViewTests
                 Assert.Equal({0, first}, Part(f))
                 Assert.Equal({0, 0}, {CInt(Field(f, "now_ItemModeList_Page")), f.ItemList_SelectPartsPrintPos})
             Finally
-                For i = 0 To 79
-                    f.Print_ItemList_Kabe(i) = i + 1
-                Next
+                order.CopyTo(f.Print_ItemList_Kabe, 0)
             End Try
         End Sub)
     End Sub
@@ -177,6 +179,7 @@ Public Class ViewTests
     Public Sub PartsSizeAndTypeChangeTheTilesAndTheBackColour()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
+            Dim old = {Array.IndexOf({16, 24, 32}, f.MapPartsSize), f.PartsType, f.Export_HtmlColor_BackUp}
             Try
                 Dim cells = f.mapscreen_size_x
                 Ui.Pick(f.PartsSizeList, 1)
@@ -194,7 +197,7 @@ Public Class ViewTests
                 Ui.Pick(f.HtmlColorList, 1)
                 Assert.Equal(1, f.Export_HtmlColor_BackUp)
             Finally
-                Ui.Pick(f.PartsSizeList, 0) : Ui.Pick(f.PartsTypeList, 0) : Ui.Pick(f.HtmlColorList, 0)
+                Ui.Pick(f.PartsSizeList, old(0)) : Ui.Pick(f.PartsTypeList, old(1)) : Ui.Pick(f.HtmlColorList, old(2))
             End Try
         End Sub)
     End Sub
@@ -208,19 +211,21 @@ Public Class ViewTests
             f.MessageIndex_Set()
             Dim switches = {f.YukaPrint_Sw, f.SpacePrint_Sw, f.ObjectPrint_Sw, f.MojiPrint_Sw, f.MessageMarkPrint_Sw, f.MousecursorPrint_Sw}
             Dim flags = {"YukaPrintSw", "SpacePrintSw", "ObjectPrintSw", "MojiPrintSw", "MessageMarkPrintSw", "CursorFramePrintSw"}
-            For i = 0 To switches.Length - 1
-                Ui.Pick(switches(i), 0)
-                Assert.True(Redrawn(f, Sub() Ui.Pick(switches(i), 1)), flags(i))
-                Assert.False(CBool(Field(f, flags(i))), flags(i))
-                Assert.True(Redrawn(f, Sub() Ui.Pick(switches(i), 0)), flags(i))
-                Assert.True(CBool(Field(f, flags(i))), flags(i))
-            Next
-            Dim shown = Shot(f.MapScreen)
-            Ui.Pick(f.MojiPrint_Sw, 1)
-            Assert.NotEqual(shown, Shot(f.MapScreen))
-            Ui.Pick(f.MojiPrint_Sw, 0)
-            Ui.Pick(f.MojiPrintStyle_Sw, 0)
+            Dim shownBefore = flags.Select(Function(n) CBool(Field(f, n))).ToArray()
+            Dim old = {f.MojiPrintStyleSw, f.PartsNarabiSw, f.MessageMarkType}
             Try
+                For i = 0 To switches.Length - 1
+                    Ui.Pick(switches(i), 0)
+                    Assert.True(Redrawn(f, Sub() Ui.Pick(switches(i), 1)), flags(i))
+                    Assert.False(CBool(Field(f, flags(i))), flags(i))
+                    Assert.True(Redrawn(f, Sub() Ui.Pick(switches(i), 0)), flags(i))
+                    Assert.True(CBool(Field(f, flags(i))), flags(i))
+                Next
+                Dim shown = Shot(f.MapScreen)
+                Ui.Pick(f.MojiPrint_Sw, 1)
+                Assert.NotEqual(shown, Shot(f.MapScreen))
+                Ui.Pick(f.MojiPrint_Sw, 0)
+                Ui.Pick(f.MojiPrintStyle_Sw, 0)
                 Assert.True(Redrawn(f, Sub() Ui.Pick(f.MojiPrintStyle_Sw, 2)))
                 Assert.Equal(2, f.MojiPrintStyleSw)
                 Assert.True(Redrawn(f, Sub() Ui.Pick(f.KabeYusen_Sw, 1)))
@@ -230,7 +235,10 @@ Public Class ViewTests
                 ' Choosing the value already set draws nothing.
                 Assert.False(Redrawn(f, Sub() Ui.Pick(f.MsgMarkTypeList, 1)))
             Finally
-                Ui.Pick(f.MojiPrintStyle_Sw, 1) : Ui.Pick(f.KabeYusen_Sw, 0) : Ui.Pick(f.MsgMarkTypeList, 0)
+                Ui.Pick(f.MojiPrintStyle_Sw, old(0)) : Ui.Pick(f.KabeYusen_Sw, old(1)) : Ui.Pick(f.MsgMarkTypeList, old(2))
+                For i = 0 To switches.Length - 1
+                    Ui.Pick(switches(i), If(shownBefore(i), 0, 1))
+                Next
             End Try
         End Sub)
     End Sub
@@ -239,6 +247,7 @@ Public Class ViewTests
     Public Sub MessagePopUpSwitchAndTimeAreSet()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
+            Dim popUp = CBool(Field(f, "MessagePopUpSw")), time = CInt(Field(f, "MessagePopUpTime_Num"))
             Try
                 Ui.Pick(f.MessagePopUp_Sw, 1)
                 Assert.False(CBool(Field(f, "MessagePopUpSw")))
@@ -246,10 +255,9 @@ Public Class ViewTests
                 Assert.Equal(3, Field(f, "MessagePopUpTime_Num"))
                 Assert.Equal(10000, f.MsgToolTip.AutoPopDelay)
             Finally
-                Ui.Pick(f.MessagePopUp_Sw, 0) : Ui.Pick(f.MessagePopUp_Time, 1)
+                Ui.Pick(f.MessagePopUp_Sw, If(popUp, 0, 1)) : Ui.Pick(f.MessagePopUp_Time, time)
             End Try
-            Assert.True(CBool(Field(f, "MessagePopUpSw")))
-            Assert.Equal(5000, f.MsgToolTip.AutoPopDelay)
+            Assert.Equal(popUp, CBool(Field(f, "MessagePopUpSw")))
         End Sub)
     End Sub
 
@@ -257,6 +265,7 @@ Public Class ViewTests
     Public Sub FunctionKeyListIsHiddenAndShown()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
+            Dim shown = CBool(Field(f, "FunctionKey_PanelPrintSw"))
             Try
                 Ui.Pick(f.FunctionPrint_Sw, 1)
                 Assert.False(CBool(Field(f, "FunctionKey_PanelPrintSw")))
@@ -265,12 +274,13 @@ Public Class ViewTests
                 Ui.Pick(f.FunctionPrint_Sw, 0)
             End Try
             Assert.True(f.FunctionKey_PartsList.Visible)
+            If Not shown Then Ui.Pick(f.FunctionPrint_Sw, 1)
         End Sub)
     End Sub
 
     ''' <summary>A 40 by 40 map, larger than the screen, for the Move menu.</summary>
     Private Shared Sub WithBigMap(f As MainForm, action As Action)
-        Dim old = {f.map_max_x, f.map_max_y}
+        Dim old = {f.map_max_x, f.map_max_y}, xy = {f.map_XY_Type, f.map_XY_Type_RorL, f.map_XY_Type_Center}
         f.map_max_x = 39 : f.map_max_y = 39 : f.now_floor = 0
         Ui.Invoke(f, "MainForm_set")
         Try
@@ -278,6 +288,7 @@ Public Class ViewTests
         Finally
             Ui.NewMap()
             f.map_max_x = old(0) : f.map_max_y = old(1)
+            f.map_XY_Type = xy(0) : f.map_XY_Type_RorL = xy(1) : f.map_XY_Type_Center = xy(2)
             f.map_pos_x = 0 : f.map_pos_y = 0
             Ui.Invoke(f, "MainForm_set")
             OpenMenu(f.移動ToolStripMenuItem)
@@ -317,19 +328,24 @@ Public Class ViewTests
     Public Sub MovingTheMapDataPutsTheClickedCellOnTheBasePoint()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
-            f.map_XY_Type = True : f.map_XY_Type_RorL = True : f.map_XY_Type_Center = False
-            f.mapdata_yuka(0, 15, 3) = 2
-            PlaceMarker(f, 4, 14)
-            f.指定した座標を基にマップデータを基点へ移動ToolStripMenuItem.PerformClick()
-            Assert.True(CBool(Field(f, "MapMove_Sw")))
-            Ui.AnswerBoxes(DialogResult.No, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 3, 15)))
-            Assert.Equal(2, f.mapdata_yuka(0, 15, 3))
-            Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 3, 15)))
-            Assert.Equal(2, f.mapdata_yuka(0, f.map_max_y, 0))
-            Assert.Equal(0, f.mapdata_yuka(0, 15, 3))
-            Assert.Equal({1, f.map_max_y - 1}, {f.NowPos_X, f.NowPos_Y})
-            f.指定した座標を基にマップデータを基点へ移動ToolStripMenuItem.PerformClick()
-            Assert.False(CBool(Field(f, "MapMove_Sw")))
+            Dim xy = {f.map_XY_Type, f.map_XY_Type_RorL, f.map_XY_Type_Center}
+            f.map_XY_Type = True : f.map_XY_Type_RorL = True : f.map_XY_Type_Center = False : f.now_floor = 0
+            Try
+                f.mapdata_yuka(0, 15, 3) = 2
+                PlaceMarker(f, 4, 14)
+                f.指定した座標を基にマップデータを基点へ移動ToolStripMenuItem.PerformClick()
+                Assert.True(CBool(Field(f, "MapMove_Sw")))
+                Ui.AnswerBoxes(DialogResult.No, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 3, 15)))
+                Assert.Equal(2, f.mapdata_yuka(0, 15, 3))
+                Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 3, 15)))
+                Assert.Equal(2, f.mapdata_yuka(0, f.map_max_y, 0))
+                Assert.Equal(0, f.mapdata_yuka(0, 15, 3))
+                Assert.Equal({1, f.map_max_y - 1}, {f.NowPos_X, f.NowPos_Y})
+                f.指定した座標を基にマップデータを基点へ移動ToolStripMenuItem.PerformClick()
+                Assert.False(CBool(Field(f, "MapMove_Sw")))
+            Finally
+                f.map_XY_Type = xy(0) : f.map_XY_Type_RorL = xy(1) : f.map_XY_Type_Center = xy(2)
+            End Try
         End Sub)
     End Sub
 
