@@ -77,14 +77,23 @@ Public Module Ui
         Raise(combo, "DropDownClosed")
     End Sub
 
-    ''' <summary>While action runs, answers the first modal dialog of type T that shows.</summary>
+    ''' <summary>
+    ''' While action runs, answers the first modal dialog of type T that shows. When the answer
+    ''' fails, the dialog is closed (Cancel) so that action ends, and the failure is thrown after it.
+    ''' </summary>
     Public Sub Answer(Of T As Form)(answerIt As Action(Of T), action As Action)
+        Dim failure As Exception = Nothing
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal)
                                    If f IsNot Nothing Then
                                        timer.Stop()
-                                       answerIt(f)
+                                       Try
+                                           answerIt(f)
+                                       Catch ex As Exception
+                                           failure = ex
+                                           f.DialogResult = DialogResult.Cancel
+                                       End Try
                                    End If
                                End Sub
         timer.Start()
@@ -93,6 +102,7 @@ Public Module Ui
         Finally
             timer.Dispose()
         End Try
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
     ''' <summary>While action runs, answers every message box with result; returns the texts they showed.</summary>

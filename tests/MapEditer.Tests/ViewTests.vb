@@ -228,8 +228,10 @@ Public Class ViewTests
                 Ui.Pick(f.MojiPrintStyle_Sw, 0)
                 Assert.True(Redrawn(f, Sub() Ui.Pick(f.MojiPrintStyle_Sw, 2)))
                 Assert.Equal(2, f.MojiPrintStyleSw)
+                Ui.Pick(f.KabeYusen_Sw, 0)
                 Assert.True(Redrawn(f, Sub() Ui.Pick(f.KabeYusen_Sw, 1)))
                 Assert.Equal(1, f.PartsNarabiSw)
+                Ui.Pick(f.MsgMarkTypeList, 0)
                 Assert.True(Redrawn(f, Sub() Ui.Pick(f.MsgMarkTypeList, 1)))
                 Assert.Equal(1, f.MessageMarkType)
                 ' Choosing the value already set draws nothing.
