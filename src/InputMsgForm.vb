@@ -14,16 +14,7 @@ Public Class InputMsgForm
         ' Length 0 means no limit.
         If Length > 0 Then Me.InputMsg.MaxLength = Length
         Me.InputMsg.Text = OldText
-        FormX = px
-        FormY = py
-        ' A px of -1 leaves placement to the system; any other point is kept on the screen.
-        If FormX <> -1 Then
-            Dim disp As Rectangle = Screen.PrimaryScreen.Bounds
-            If FormX > disp.Width - Me.Width - 8 Then FormX = disp.Width - Me.Width - 8
-            If FormY > disp.Height - Me.Height - 48 Then FormY = disp.Height - Me.Height - 48
-            If FormX < 0 Then FormX = 0
-            If FormY < 0 Then FormY = 0
-        End If
+        InputStrForm.KeepOnScreen(Me, px, py, FormX, FormY)
         Return MyBase.ShowDialog(Owner)
     End Function
     Public Function GetValue() As String

@@ -10,18 +10,24 @@ Public Class InputStrForm
         ' Length 0 means no limit.
         If Length > 0 Then Me.InputStr.MaxLength = Length
         Me.InputStr.Text = OldText
+        KeepOnScreen(Me, px, py, FormX, FormY)
+        Return MyBase.ShowDialog(Owner)
+    End Function
+    ''' <summary>
+    ''' Stores the requested position in FormX/FormY, kept on the primary screen; a px of -1 leaves
+    ''' the placement to the system. InputMsgForm places itself the same way.
+    ''' </summary>
+    Friend Shared Sub KeepOnScreen(ByVal f As Form, ByVal px As Long, ByVal py As Long, ByRef FormX As Long, ByRef FormY As Long)
         FormX = px
         FormY = py
-        ' A px of -1 leaves placement to the system; any other point is kept on the screen.
         If FormX <> -1 Then
             Dim disp As Rectangle = Screen.PrimaryScreen.Bounds
-            If FormX > disp.Width - Me.Width - 8 Then FormX = disp.Width - Me.Width - 8
-            If FormY > disp.Height - Me.Height - 48 Then FormY = disp.Height - Me.Height - 48
+            If FormX > disp.Width - f.Width - 8 Then FormX = disp.Width - f.Width - 8
+            If FormY > disp.Height - f.Height - 48 Then FormY = disp.Height - f.Height - 48
             If FormX < 0 Then FormX = 0
             If FormY < 0 Then FormY = 0
         End If
-        Return MyBase.ShowDialog(Owner)
-    End Function
+    End Sub
     Public Function GetValue() As String
         Return Me.InputStr.Text
     End Function
