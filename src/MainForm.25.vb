@@ -1127,9 +1127,9 @@ Partial Public Class MainForm
     End Sub
     ''' <summary>
     ''' Adjusts the zoom limits after the tile size changes. Zooming to 16 scales the stored
-    ''' full-size maximum. Zooming to 24 from 16, or to 32 from either size, derives only the
-    ''' *_max_zoom values. Those branches leave mapscreen_size_x_max and mapscreen_size_y_max
-    ''' untouched, so a later zoom back to 16 starts from the stored values.
+    ''' full-size maximum. Zooming to 24 or 32 from 16 derives only the *_max_zoom values, and a
+    ''' switch between 24 and 32 goes by way of 16. Those branches leave mapscreen_size_x_max and
+    ''' mapscreen_size_y_max untouched, so a later zoom back to 16 starts from the stored values.
     ''' </summary>
     Private Sub ZoomChangeAfter_MapScreenMaxCheck(ByVal BackUpSize As Integer)
         'ズーム変更後のマップスクリーン最大値を調整する　BackUpSize <> MapPartsSizeの時のみ呼ばれる
@@ -1147,6 +1147,16 @@ Partial Public Class MainForm
 
         Dim DKsitai1 As Integer '差が大きいほうA
         Dim DKsitai2 As Integer '差が大きいほうB
+
+        ' Between 24 and 32 the limits go by way of 16, the size whose maximum is stored, so that
+        ' switching between them leaves that maximum as it was.
+        If BackUpSize <> 16 And MapPartsSize <> 16 Then
+            Dim NewSize As Integer = MapPartsSize
+            MapPartsSize = 16
+            ZoomChangeAfter_MapScreenMaxCheck(BackUpSize)
+            MapPartsSize = NewSize
+            BackUpSize = 16
+        End If
 
         'マップスクリーンの座標とスク向きを取得している
         oldm_x_max = mapscreen_size_x_max
@@ -1218,37 +1228,6 @@ Partial Public Class MainForm
                         End If
 
                         mapscreen_size_y_max_zoom = anser_x - 1
-
-                    Case 32
-                        '変更前のサイズが32の時
-                        '前のサイズから変更後のサイズへ変換
-                        sp_time = BackUpSize / MapPartsSize
-
-                        '新サイズのX軸の終端座標を取得
-                        sp_maxx = CInt(Math.Floor((sp_maxx + 1) * sp_time) - 1)
-                        '新サイズのY軸の終端座標を取得
-                        sp_maxy = CInt(Math.Floor((sp_maxy + 1) * sp_time) - 1)
-
-                        '新サイズと旧サイズのデータの差を取得
-                        DKsitai1 = sp_maxx - mapscreen_size_x_max
-                        If DKsitai1 < 0 Then
-                            DKsitai1 = DKsitai1 * -1
-                        End If
-
-                        '新サイズと旧サイズのデータの差を取得
-                        DKsitai2 = sp_maxy - mapscreen_size_y_max
-                        If DKsitai2 < 0 Then
-                            DKsitai2 = DKsitai2 * -1
-                        End If
-
-                        If DKsitai1 > 1 Or DKsitai2 > 1 Then
-                            '取得した新旧サイズのXかY軸に差が1より大きい場合
-                            mapscreen_size_x_max = sp_maxx
-                            mapscreen_size_y_max = sp_maxy
-                        End If
-
-                        mapscreen_size_x_max_zoom = mapscreen_size_x_max
-                        mapscreen_size_y_max_zoom = mapscreen_size_y_max
 
                 End Select
 

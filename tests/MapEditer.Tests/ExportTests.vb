@@ -239,9 +239,6 @@ Public Class ExportTests
                                Assert.Equal({t, size}, {f.PartsType, f.MapPartsSize})
                                ' The sheets of that size are loaded: 17 wall and 16 floor cells a row.
                                Assert.Equal({17 * size, 16 * size}, {f.kabe_img.Width, f.yuka_img.Width})
-                               ' Back to 16 before the next size: a switch from 24 to 32 changes the
-                               ' screen size kept for 16 (see the note on ZoomChangeAfter_MapScreenMaxCheck).
-                               Ui.Pick(f.PartsSizeList, 0)
                            Next
                        Next
                    Finally

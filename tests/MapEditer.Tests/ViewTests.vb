@@ -203,6 +203,26 @@ Public Class ViewTests
     End Sub
 
     <Fact>
+    Public Sub SwitchingBetween24And32KeepsTheScreenSizeOf16()
+        Ui.Run(Sub()
+            Dim f = Ui.NewMap()
+            Ui.Pick(f.PartsSizeList, 0)
+            Dim at16 = {f.mapscreen_size_x_max, f.mapscreen_size_y_max, f.mapscreen_size_x, f.mapscreen_size_y}
+            For Each way In {({1, 2}), ({2, 1})}
+                Ui.Pick(f.PartsSizeList, way(0))
+                Ui.Pick(f.PartsSizeList, way(1))
+                Dim atWay = {f.mapscreen_size_x_max_zoom, f.mapscreen_size_x}
+                ' The same size reached straight from 16 gives the same screen.
+                Ui.Pick(f.PartsSizeList, 0)
+                Assert.Equal(at16, {f.mapscreen_size_x_max, f.mapscreen_size_y_max, f.mapscreen_size_x, f.mapscreen_size_y})
+                Ui.Pick(f.PartsSizeList, way(1))
+                Assert.Equal(atWay, {f.mapscreen_size_x_max_zoom, f.mapscreen_size_x})
+                Ui.Pick(f.PartsSizeList, 0)
+            Next
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LayerMarkTextAndOrderSwitchesSetTheirFlagAndRedrawTheMap()
         Ui.Run(Sub()
             Dim f = Ui.NewMap()
