@@ -662,7 +662,7 @@ Public Class FileExportForm
         sfd.FileName = "MapData_Export"
         sfd.FilterIndex = 1
         sfd.Filter = lng_text(text_export_txt2)
-        sfd.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+        sfd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 
         If sfd.ShowDialog() = DialogResult.OK Then
 
@@ -714,7 +714,7 @@ Public Class FileExportForm
         DirName = MainForm.FileName_Directory_clip(MainForm.Export_ExternalStyleSheet_FileName)
 
         If DirName = vbNullString Then
-            DirName = My.Application.Info.DirectoryPath & "\html\"
+            DirName = My.Application.Info.DirectoryPath & "/html/"
         End If
 
         'ダイアログボックスの設定

@@ -249,7 +249,7 @@ Partial Public Class MainForm
         sfd.FileName = fName
         sfd.FilterIndex = 1
         sfd.Filter = lng_text(text_mapdata) & "(*.map)|*.map"
-        sfd.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+        sfd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
         If sfd.ShowDialog() = DialogResult.OK Then
             ' The name and title change only when MapData_Save reports success, so a failed save
             ' keeps the old name.
@@ -273,7 +273,7 @@ Partial Public Class MainForm
         ofd.FileName = ""
         ofd.FilterIndex = 1
         ofd.Filter = lng_text(text_mapdata) & "(*.map)|*.map"
-        ofd.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+        ofd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
         If ofd.ShowDialog() = DialogResult.OK Then
             If MapData_Load(ofd.FileName) Then
                 now_FileMame = ofd.FileName
@@ -297,7 +297,7 @@ Partial Public Class MainForm
             sfd.FileName = "MapData"
             sfd.FilterIndex = 1
             sfd.Filter = lng_text(text_mapdata) & "(*.map)|*.map"
-            sfd.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+            sfd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
             If sfd.ShowDialog() = DialogResult.OK Then
                 If MapData_Save(sfd.FileName) Then
                     now_FileMame = sfd.FileName

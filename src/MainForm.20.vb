@@ -363,6 +363,8 @@ Partial Public Class MainForm
         If InputStrForm.DialogResult = DialogResult.OK Then
             MapName = InputStrForm.GetValue()
             MapName_Print()
+            DataChange_chk = True
+            new_map_chk = False
         End If
         InputStrForm.Dispose()
     End Sub
@@ -373,6 +375,8 @@ Partial Public Class MainForm
         If InputStrForm.DialogResult = DialogResult.OK Then
             FloorName(now_floor) = InputStrForm.GetValue()
             MapName_Print()
+            DataChange_chk = True
+            new_map_chk = False
             ' When the view display is open, it is refreshed so it picks up the new name.
             If ViewDisplayForm_Sw = True Then
                 ViewDisplayForm.ViewDisplay_NowPosPrint()

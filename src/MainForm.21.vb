@@ -191,7 +191,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.bmp|*.bmp"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					' 更新処理 
 					MapScreen.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
@@ -208,7 +208,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.png|*.png"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					' 更新処理 
 					MapScreen.Image.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Png)
@@ -220,7 +220,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.bmp|*.bmp"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					fn_Head = FileSave_Filename_clip(SaveFileDialog1.FileName)
 					For i = 0 To map_max_floor
@@ -250,7 +250,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.png|*.png"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					fn_Head = FileSave_Filename_clip(SaveFileDialog1.FileName)
 					For i = 0 To map_max_floor
@@ -293,7 +293,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.html|*.html"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\html\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/html/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					' 更新処理 
 					i = now_floor + 1
@@ -339,7 +339,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.html|*.html"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\html\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/html/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					fn_Head = FileSave_Filename_clip(SaveFileDialog1.FileName)
 					For i = 0 To map_max_floor
@@ -403,7 +403,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.txt|*.txt"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					Html_Title = lng_text(text_kakko1) & MapName & lng_text(text_kakko1_kaeshi)
 					' Writes messages for all floors, 0 to map_max_floor.
@@ -416,7 +416,7 @@ Partial Public Class MainForm
 				SaveFileDialog1.FilterIndex = 1
 				SaveFileDialog1.Filter = "*.txt|*.txt"
 				'VB.Net用
-				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+				SaveFileDialog1.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
 				If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
 					Html_Title = lng_text(text_kakko1) & MapName & lng_text(text_kakko1_kaeshi)
 					' Writes messages for the current floor only.

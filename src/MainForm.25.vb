@@ -399,7 +399,7 @@ Partial Public Class MainForm
 
         End If
 
-        InputNumForm.Dispose()
+        InputFloorNumForm.Dispose()
 
     End Sub
 

@@ -726,7 +726,7 @@ End_f:
             Dim INIFileFolderName As String = FileName_Directory_clip(Map_OutsideFile_Name)
             ' Falls back to the MapData folder next to the executable when no folder can be taken
             ' from the current link.
-            If INIFileFolderName = Nothing Then INIFileFolderName = My.Application.Info.DirectoryPath & "\MapData\"
+            If INIFileFolderName = Nothing Then INIFileFolderName = My.Application.Info.DirectoryPath & "/MapData/"
 
             'タイトルの設定
             odl.Title = lng_text(text_Open_an_external_file)
@@ -774,7 +774,7 @@ End_f:
         If MousePos = MouseButtons.Left Then
             Dim OldFilefolder As String = Floor_OutsideFile_Name(now_floor)
             Dim INIFileFolderName As String = FileName_Directory_clip(Floor_OutsideFile_Name(now_floor))
-            If INIFileFolderName = Nothing Then INIFileFolderName = My.Application.Info.DirectoryPath & "\MapData\"
+            If INIFileFolderName = Nothing Then INIFileFolderName = My.Application.Info.DirectoryPath & "/MapData/"
 
             'タイトルの設定
             odl.Title = lng_text(text_Open_an_external_file)

@@ -907,10 +907,8 @@ Public Class MapSettingForm
             End If
         End If
 
-        ' At MapPartsSize 16, a changed unzoomed maximum applies the settings and forces a rebuild
-        ' even when the user answered No.
+        ' At MapPartsSize 16, a changed unzoomed maximum forces a rebuild when the settings are applied.
         If OLD_mapscreen_size_x_max <> OLD_mapscreen_size_x Then
-            q_msg_sw = True
             MapSize_Change = True
         End If
 

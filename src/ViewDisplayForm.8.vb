@@ -436,7 +436,7 @@ ExitPoint:
                 ViewFileDialog.FileName = "View_" & MainForm.MapName & " " & MainForm.FloorName(MainForm.now_floor)
                 ViewFileDialog.FilterIndex = 1
                 ViewFileDialog.Filter = "*.bmp|*.bmp"
-                ViewFileDialog.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+                ViewFileDialog.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
                 If ViewFileDialog.ShowDialog() <> DialogResult.OK Then
                     Exit Sub
                 End If
@@ -445,7 +445,7 @@ ExitPoint:
                 ViewFileDialog.FileName = "View_" & MainForm.MapName & " " & MainForm.FloorName(MainForm.now_floor)
                 ViewFileDialog.FilterIndex = 1
                 ViewFileDialog.Filter = "*.png|*.png"
-                ViewFileDialog.InitialDirectory = My.Application.Info.DirectoryPath & "\MapData\"
+                ViewFileDialog.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
                 If ViewFileDialog.ShowDialog() <> DialogResult.OK Then
                     Exit Sub
                 End If

@@ -66,11 +66,18 @@ Public Class DialogTests
             Dim f = Ui.NewMap()
             f.now_floor = 0
             f.mapdata_yuka(0, 3, 3) = 2
-            Dim texts = MapSettings(f, Sub(d)
-                d.Set_MapSizeX.Value = 10 : d.Set_map_max_floor.Value = 2
-            End Sub, DialogResult.No)
+            Assert.Equal(16, f.MapPartsSize)
+            Dim screen = f.mapscreen_size_x_max_zoom, stayed = False
+            ' A changed display size too: No still applies nothing and leaves the dialog open.
+            Dim texts = Ui.AnswerBoxes(DialogResult.No, Sub() Ui.Answer(Of MapSettingForm)(Sub(d)
+                d.Set_MapSizeX.Value = 10 : d.Set_map_max_floor.Value = 2 : d.Set_MapcreenSize_X_Max.Value = screen + 6
+                d.btnOK.PerformClick()
+                stayed = d.Visible AndAlso d.DialogResult <> DialogResult.OK
+                d.btnCancel.PerformClick()
+            End Sub, Sub() f.マップの設定MToolStripMenuItem.PerformClick()))
             Assert.Single(texts)
-            Assert.Equal({19, 19, 9, 2}, {f.map_max_x, f.map_max_y, f.map_max_floor, CInt(f.mapdata_yuka(0, 3, 3))})
+            Assert.True(stayed)
+            Assert.Equal({19, 19, 9, 2, screen}, {f.map_max_x, f.map_max_y, f.map_max_floor, CInt(f.mapdata_yuka(0, 3, 3)), f.mapscreen_size_x_max_zoom})
             Ui.Answer(Of MapSettingForm)(Sub(d)
                 d.Set_MapSizeX.Value = 10
                 d.btnCancel.PerformClick()
@@ -259,6 +266,31 @@ Public Class DialogTests
                 Ui.Raise(d.Select_FloorName, "DoubleClick")
             End Sub, Sub() Ui.Raise(button, "Click"))
             Assert.Equal(0, f.now_floor)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FloorNumberPickerReachesFloorsAddedSinceItWasShown()
+        Ui.Run(Sub()
+            Dim f = Ui.NewMap()
+            Dim page = CType(Field(f, "Floor_Page"), Control)
+            KeepingMapSettings(f, Sub()
+                f.now_floor = 0
+                Ui.Answer(Of InputFloorNumForm)(Sub(d)
+                    d.Set_Num.Value = 10
+                    d.btnOK.PerformClick()
+                End Sub, Sub() Ui.Raise(page, "Click"))
+                MapSettings(f, Sub(d) d.Set_map_max_floor.Value = 12)
+                Ui.Raise(Field(f, "FloorPlus_btn"), "Click")
+                Ui.Raise(Field(f, "FloorPlus_btn"), "Click")
+                Assert.Equal("12/12", page.Text)
+                Ui.Answer(Of InputFloorNumForm)(Sub(d)
+                    Assert.Equal({12, 12}, {CInt(d.Set_Num.Value), CInt(d.Set_Num.Maximum)})
+                    d.Set_Num.Value = 11
+                    d.btnOK.PerformClick()
+                End Sub, Sub() Ui.Raise(page, "Click"))
+                Assert.Equal(10, f.now_floor)
+            End Sub)
         End Sub)
     End Sub
 

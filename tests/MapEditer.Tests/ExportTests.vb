@@ -164,6 +164,52 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub MapsPicturesAndPagesSavedInTheOfferedFolderLandThereUnderTheOfferedNames()
+        Dim name = "u" & Guid.NewGuid().ToString("N").Substring(0, 8), offered As String = Nothing
+        Dim mapData = Path.Combine(AppDir, "MapData"), html = Path.Combine(AppDir, "html")
+        Ui.Run(Sub()
+                   Dim f = Ui.NewMap()
+                   Try
+                       FileTests.FillMap(f)
+                       f.MapName = name
+                       FileDialogs.AnswerFileDialogs(Sub() f.名前を付けて保存AToolStripMenuItem.PerformClick(), name)
+                       Ui.NewMap()
+                       FileDialogs.AnswerFileDialogs(Sub() f.マップデータを開くToolStripMenuItem.PerformClick(), name & ".map")
+                       Assert.True(File.Exists(mapData & "/" & name & ".map"))
+                       Assert.Equal(name, f.MapName)
+
+                       Dim open As Action = Sub() f.ExportMenu.PerformClick()
+                       Export(open, ExportType.Png, False, offered)
+                       AssertPicture(mapData & "/" & name & " " & f.FloorName(0) & ".png", ImageFormat.Png)
+                       Export(open, ExportType.Bmp, True, offered)
+                       AssertPicture(mapData & "/" & name & ".bmp", ImageFormat.Bmp)
+                       AssertPicture(mapData & "/" & name & "2.bmp", ImageFormat.Bmp)
+                       Export(open, ExportType.Html, False, offered)
+                       Assert.Equal({name & "1.png"}, AssertLinksBeside(html & "/" & name & ".html"))
+
+                       ' The 3D window's picture, without its frame.
+                       f.NowPos_X = 3 : f.NowPos_Y = 4 : f.NowPos_Floor = 0 : f.NowPos_PrintSw = True
+                       f.ViewDisplayOpen.PerformClick()
+                       Ui.Answer(Of ViewGrpExportForm)(Sub(d)
+                                                           Try
+                                                               d.WakuPrint_Export.SelectedIndex = 3
+                                                               FileDialogs.AnswerFileDialogs(Sub() d.HDD_Save_Btn.PerformClick(), offered)
+                                                           Finally
+                                                               d.btnCancel.PerformClick()
+                                                           End Try
+                                                       End Sub, Sub() Global.MapEditer.My.MyProject.Forms.ViewDisplayForm.ファイル出力ToolStripMenuItem.PerformClick())
+                       AssertPicture(mapData & "/View_" & name & " " & f.FloorName(0) & ".png", ImageFormat.Png)
+                   Finally
+                       If f.ViewDisplayForm_Sw Then Global.MapEditer.My.MyProject.Forms.ViewDisplayForm.Close()
+                       Ui.NewMap()
+                   End Try
+               End Sub)
+        For Each made In Directory.GetFiles(mapData, "*" & name & "*").Concat(Directory.GetFiles(html, name & "*"))
+            IO.File.Delete(made)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ExportsMessagesAndMapDataAsText()
         Dim dir = NewFolder()
         Dim sjis = Text.Encoding.GetEncoding("shift_jis")

@@ -14,7 +14,8 @@ Friend Module FileDialogs
 
     ''' <summary>
     ''' While action runs, answers each file dialog that shows by typing the next of paths into its
-    ''' file name box and pressing Open/Save. Returns the dialogs' titles, in order.
+    ''' file name box (Nothing keeps the name offered) and pressing Open/Save. Returns the dialogs'
+    ''' titles, in order.
     ''' </summary>
     Public Function AnswerFileDialogs(action As Action, ParamArray paths() As String) As List(Of String)
         Dim titles As New List(Of String)
@@ -26,7 +27,7 @@ Friend Module FileDialogs
                                    Dim dialog = TryCast(Field(f, "owner"), FileDialog)
                                    If dialog Is Nothing Then Return
                                    titles.Add(f.Text)
-                                   CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = paths(titles.Count - 1)
+                                   If paths(titles.Count - 1) IsNot Nothing Then CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = paths(titles.Count - 1)
                                    CType(Field(dialog, "openSaveButton"), Button).PerformClick()
                                End Sub
         timer.Start()

@@ -70,6 +70,27 @@ Public Class MarkerAndInputTests
     End Sub
 
     <Fact>
+    Public Sub AcceptedRenamesCountAsChangesAndCancelledOnesDoNot()
+        Ui.Run(Sub()
+                   Dim f = Ui.NewMap()
+                   For Each label In {f.MapName_Text, f.FloorName_Text}
+                       Ui.Answer(Of InputStrForm)(Sub(d)
+                                                       d.InputStr.Text = "別名"
+                                                       d.btnCancel.PerformClick()
+                                                   End Sub, Sub() Ui.Raise(label, "Click"))
+                       Assert.Empty(Ui.AnswerBoxes(DialogResult.No, Sub() f.新規作成ToolStripMenuItem.PerformClick()))
+                       Ui.Answer(Of InputStrForm)(Sub(d)
+                                                       d.InputStr.Text = "別名"
+                                                       d.btnOK.PerformClick()
+                                                   End Sub, Sub() Ui.Raise(label, "Click"))
+                       Assert.Single(Ui.AnswerBoxes(DialogResult.No, Sub() f.新規作成ToolStripMenuItem.PerformClick()))
+                       Assert.Equal("別名", label.Text)
+                       Ui.NewMap()
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MessageDialogTakesAndGivesBackItsSize()
         Ui.Run(Sub()
                    Dim f = Ui.NewMap()
