@@ -45,7 +45,7 @@ Public Class CenterCorrectionSetForm
 
         ' Load runs inside this call and reads FormX, FormY and XY_sw, so they must be set before
         ' it.
-        Call Me.ShowDialog(Owner)
+        Return Me.ShowDialog(Owner)
     End Function
     Private Function lng_text_Load() As Boolean
 
@@ -91,12 +91,13 @@ Public Class CenterCorrectionSetForm
     Private Sub CenterCorrectionSetForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
-        lng_text_Load()
-        Me.Text = lng_text(text_Title)
-        Label5.Text = lng_text(text_x)
-        Label6.Text = lng_text(text_y)
-        btnOK.Text = lng_text(text_OK)
-        btnCancel.Text = lng_text(text_Cancel)
+        If lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+            Label5.Text = lng_text(text_x)
+            Label6.Text = lng_text(text_y)
+            btnOK.Text = lng_text(text_OK)
+            btnCancel.Text = lng_text(text_Cancel)
+        End If
         If Not FormX = -1 Then
             Me.Location = New System.Drawing.Point(CInt(FormX), CInt(FormY))
         End If
