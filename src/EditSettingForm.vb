@@ -34,7 +34,7 @@ Public Class EditSettingForm
             If FormY < 0 Then FormY = 0
         End If
 
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     Private Sub EditSettingForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
