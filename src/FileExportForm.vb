@@ -102,7 +102,7 @@ Public Class FileExportForm
             If FormX < 0 Then FormX = 0
             If FormY < 0 Then FormY = 0
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     ''' <summary>
@@ -110,7 +110,7 @@ Public Class FileExportForm
     ''' choices below are always written back to MainForm.
     ''' </summary>
     Private Sub FileExportForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
-        MainForm.Export_PartsType = Me.PartsTypeList_Export.SelectedIndex
+        MainForm.Export_PartsType = PartsType_FullIndex()
         ' A SelectedIndex of -1 matches no case and leaves Export_MapPartsSize unchanged.
         Select Case Me.PartsSizeList_Export.SelectedIndex
             Case 0
@@ -207,9 +207,13 @@ Public Class FileExportForm
 
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
 
-        ' The returned flag is not checked here, so labels fed from an entry the loader never
-        ' filled get Nothing.
-        Call lng_text_Load()
+        ' When the loader fails, entries it never filled get their index as text, so every combo
+        ' item stays distinct.
+        If lng_text_Load() = False Then
+            For i = 0 To lng_text_max - 1
+                If lng_text(i) Is Nothing Then lng_text(i) = CStr(i)
+            Next i
+        End If
 
         Me.Text = lng_text(text_Title)
         Me.Label5.Text = lng_text(text_Label)
@@ -289,8 +293,8 @@ Public Class FileExportForm
         Next i
         Me.PartsTypeList_Export.DropDownStyle = ComboBoxStyle.DropDownList
 
-        ' Export_PartsType is read here as a PartsTypeName index but written back from
-        ' SelectedIndex, the index in the filtered list.
+        ' Export_PartsType is read here as a PartsTypeName index and written back through
+        ' PartsType_FullIndex, which maps the filtered-list index to that index.
         Me.PartsTypeList_Export.Text = MainForm.PartsTypeName(MainForm.Export_PartsType)
 
         'メッセージマークタイプ名
@@ -517,9 +521,24 @@ Public Class FileExportForm
 
     Private Sub Object_Export_DropDownClosed(sender As Object, e As EventArgs) Handles AllOrSelectArea_Export.DropDownClosed
 
-        MainForm.Export_Object_BackUp = Me.AllOrSelectArea_Export.SelectedIndex
+        If MainForm.ExportMapArea_X = -1 Then
+            MainForm.Export_Object_BackUp = Me.AllOrSelectArea_Export.SelectedIndex
+        End If
 
     End Sub
+
+    Private Function PartsType_FullIndex() As Integer
+        Dim i As Integer
+        Dim n As Integer = -1
+        If Me.PartsTypeList_Export.SelectedIndex < 0 Then Return MainForm.Export_PartsType
+        For i = 0 To 10 - 1
+            If MainForm.PartsTypeName(i) <> "" Then
+                n = n + 1
+                If n = Me.PartsTypeList_Export.SelectedIndex Then Return i
+            End If
+        Next i
+        Return MainForm.Export_PartsType
+    End Function
 
     Private Sub HtmlColorList_Export_DropDownClosed(sender As Object, e As EventArgs) Handles HtmlColorList_Export.DropDownClosed
 
@@ -559,7 +578,7 @@ Public Class FileExportForm
 
         MainForm.ExportSw = True
 
-        MainForm.Export_PartsType = Me.PartsTypeList_Export.SelectedIndex
+        MainForm.Export_PartsType = PartsType_FullIndex()
 
         Select Case Me.PartsSizeList_Export.SelectedIndex
             Case 0
