@@ -38,8 +38,8 @@ Public Class FloorOffsetSetForm
         Set_X.Value = Old_X
         Set_Y.Value = Old_Y
 
-        MainForm.CenterCorrection_Set_X = Old_X
-        MainForm.CenterCorrection_Set_Y = Old_Y
+        MainForm.FloorOffset_Set_X = Old_X
+        MainForm.FloorOffset_Set_Y = Old_Y
 
         '表示位置用一時変数
         FormX = px
@@ -69,7 +69,7 @@ Public Class FloorOffsetSetForm
         End If
 
 
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     ''' <summary>
