@@ -23,8 +23,10 @@ Public Class FloorReplacementForm
 
 
         Me.Text = FormTitle
-        ' Values are set before the new range, so Old_Num_1 and Old_Num_2 must fit the designer
-        ' range of 1 to 100 at this point.
+        ' Values are set after the new maximum but before the new minimum, so Old_Num_1 and
+        ' Old_Num_2 must fit the range of 1 to Num_Max at this point.
+        Set_Num_1.Maximum = Num_Max
+        Set_Num_2.Maximum = Num_Max
         Set_Num_1.Value = Old_Num_1
         Set_Num_2.Value = Old_Num_2
         ArrowMarkLabel.Text = ArrowMark
@@ -61,7 +63,7 @@ Public Class FloorReplacementForm
             If FormY < 0 Then FormY = 0
         End If
         'フォームの表示
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
     ''' <summary>
     ''' Returns False on a missing file or fewer than two lines; slots for lines not read stay
