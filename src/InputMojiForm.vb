@@ -44,7 +44,7 @@ Public Class InputMojiForm
                 FormY = 0
             End If
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
     Public Function GetValue() As String
         Return Me.InputMoji.Text
@@ -72,10 +72,11 @@ Public Class InputMojiForm
     End Function
     Private Sub InputMsgForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
-        lng_text_Load()
-        Me.Text = lng_text(text_Title)
-        btnOK.Text = lng_text(text_OK)
-        btnCancel.Text = lng_text(text_Cancel)
+        If lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+            btnOK.Text = lng_text(text_OK)
+            btnCancel.Text = lng_text(text_Cancel)
+        End If
         ' The point stored by ShowDialog is applied here because Load runs inside
         ' MyBase.ShowDialog.
         If FormX <> -1 Then Me.Location = New Point(FormX, FormY)
