@@ -41,7 +41,7 @@ Public Class InputNumForm
                 FormY = 0
             End If
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
     Private Function lng_text_Load() As Boolean
         Dim fname As String
@@ -64,7 +64,7 @@ Public Class InputNumForm
     Private Sub InputNumForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
         lng_text_Load()
-        Me.Text = lng_text(text_Title)
+        If Me.Text = "" Then Me.Text = lng_text(text_Title)
         btnOK.Text = lng_text(text_OK)
         btnCancel.Text = lng_text(text_Cancel)
         If FormX <> -1 Then Me.Location = New Point(FormX, FormY)
