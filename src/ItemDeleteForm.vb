@@ -52,7 +52,7 @@ Public Class ItemDeleteForm
                 FormY = 0
             End If
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     Private Function lng_text_Load() As Boolean
@@ -283,6 +283,7 @@ Public Class ItemDeleteForm
         g2.Dispose()
         g3.Dispose()
         g4.Dispose()
+        h_p.Dispose()
     End Sub
 
     'フォームを右クリックした場合は閉じる
