@@ -307,6 +307,7 @@ Partial Public Class MainForm
             sfd.Dispose()
         Else
             MapData_Save(now_FileMame)
+            sfd.Dispose()
         End If
     End Sub
 
