@@ -246,7 +246,7 @@ Partial Public Class MainForm
                 ' Only the first 13 characters are compared, so anything written after
                 ' PartsTypeName in the key is ignored. The slot a line fills comes from its
                 ' position (iy), not from the key text, so the ten entries must appear in order.
-                If strFileDName.Length > 13 Then
+                If strFileDName IsNot Nothing AndAlso strFileDName.Length > 13 Then
                     strFileDName = strFileDName.Substring(0, 13)
                 End If
                 If (strFileDName Is Nothing) Or (strFileDName <> "PartsTypeName") Then Return False
