@@ -371,7 +371,7 @@ Partial Public Class MainForm
 
                 Dim moji_y_correction As Integer
 
-                If MapPartsSize > 16 And myLoop <= 99 Then
+                If MapPartsSize > 16 And MapPosition <= 99 Then
                     moji_y_correction = 4
                 Else
                     moji_y_correction = 0
@@ -652,6 +652,7 @@ Partial Public Class MainForm
 
         myFont.Dispose()
         BackBrush.Dispose()
+        TextBrush.Dispose()
         myGraphics.Dispose()
 
         ControlSelectList.Invalidate()
