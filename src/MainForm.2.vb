@@ -690,6 +690,7 @@ Partial Public Class MainForm
                 ' These sizes live in form fields and hold the last popup's values until the next
                 ' popup.
                 ToolTip_WakuSize_y = e.ToolTipSize.Height
+                fontstyle.Dispose()
                 'フォントの生成
                 fontstyle = New Font(set_MsgFont, Int(set_MsgFontSize * 1.12))
                 'サイズを定める
@@ -699,12 +700,14 @@ Partial Public Class MainForm
                 ' This is measured last, so the tooltip is sized for the enlarged font even though
                 ' the normal size was recorded too.
                 ToolTip_WakuSize_big_y = e.ToolTipSize.Height
+                fontstyle.Dispose()
             ' OwnerDraw is left unchanged here, so it keeps whatever value an earlier popup set.
             Case 2
                 'フォントの生成
                 fontstyle = New Font(set_MsgFont, Int(set_MsgFontSize * 1.12))
                 'サイズを定める
                 e.ToolTipSize = TextRenderer.MeasureText(MsgToolTip.GetToolTip(e.AssociatedControl), fontstyle)
+                fontstyle.Dispose()
             Case Else
                 MsgToolTip.OwnerDraw = False
         End Select
