@@ -185,6 +185,10 @@ Partial Public Class MainForm
                                 End If
                             Next
                         End If
+                    Next
+                Next
+                For y = wy To ey
+                    For x = wx To ex
                         MessageIndex(now_floor, y, x) = Copy_MessageIndex(Copy_Start_Y + (y - wy), Copy_Start_X + (x - wx))
                         For z = 0 To MessageDataMax
                             If Copy_MessageDataXY(z, 0) = Copy_Start_X + (x - wx) And Copy_MessageDataXY(z, 1) = Copy_Start_Y + (y - wy) Then
@@ -326,13 +330,13 @@ Partial Public Class MainForm
         ' The cursor is put back on the button's centre so repeated clicks keep hitting it after
         ' the floor change redraws the form.
         Dim x As Integer = MapNamePanel.Location.X + FloorMinus_btn.Location.X + FloorMinus_btn.Width \ 2
-        Dim y As Integer = MapNamePanel.Location.Y + FloorMinus_btn.Location.Y + FloorMinus_btn.Width \ 2
+        Dim y As Integer = MapNamePanel.Location.Y + FloorMinus_btn.Location.Y + FloorMinus_btn.Height \ 2
         Cursor.Position = Me.PointToScreen(New Point(x, y))
     End Sub
     Private Sub FloorPlus_btn_Click(sender As Object, e As EventArgs) Handles FloorPlus_btn.Click
         Floor_Plus()
         Dim x As Integer = MapNamePanel.Location.X + FloorPlus_btn.Location.X + FloorPlus_btn.Width \ 2
-        Dim y As Integer = MapNamePanel.Location.Y + FloorPlus_btn.Location.Y + FloorPlus_btn.Width \ 2
+        Dim y As Integer = MapNamePanel.Location.Y + FloorPlus_btn.Location.Y + FloorPlus_btn.Height \ 2
         Cursor.Position = Me.PointToScreen(New Point(x, y))
     End Sub
     ''' <summary>
@@ -466,6 +470,7 @@ Partial Public Class MainForm
             If Obj <> 0 Then c2 = c2 + 10 : Layer_Count += 1
             Select Case c2
                 Case 0
+                    g.Dispose()
                     Exit Sub
                 Case 1
                 Case 5

@@ -231,6 +231,16 @@ Public Class ModeTests
                    Assert.Single(Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 10, 10))))
                    Assert.Equal({1, 0, 2}, {CInt(f.mapdata_yuka(0, 10, 10)), f.MessageIndex(0, 10, 10), f.MessageIndex(0, 3, 3)})
                    Assert.Empty(MessagesAt(f, 10, 10))
+                   ' Still full: the two messages on the later target cell make room for the two copied to the earlier one.
+                   f.MessageDataXY(0, 2, 0) = 11 : f.MessageDataXY(0, 2, 1) = 10
+                   f.MessageDataXY(0, 3, 0) = 11 : f.MessageDataXY(0, 3, 1) = 10
+                   f.MessageIndex_Set()
+                   Ui.SelectMode(f, 1)
+                   TwoClicks(f, Ui.CellPoint(f, 3, 3), Ui.CellPoint(f, 4, 3))
+                   Ui.Raise(f.CopyBtn, "Click")
+                   Assert.Empty(Ui.AnswerBoxes(DialogResult.No, Sub() Ui.ClickMap(f, Ui.CellPoint(f, 10, 10))))
+                   Assert.Equal({"一", "二"}, MessagesAt(f, 10, 10))
+                   Assert.Empty(MessagesAt(f, 11, 10))
                End Sub)
     End Sub
 
