@@ -177,6 +177,7 @@ Partial Public Class MainForm
 		Bitmap_Width = MapScreen.Width
 		Bitmap_Height = MapScreen.Height
 
+		Try
 		Select Case sw
 
 			Case 0
@@ -537,6 +538,7 @@ Partial Public Class MainForm
 				End Try
 		End Select
 
+		Finally
 		'追加_3_20020322
 		mapscreen_size_x = OLD_mapscreen_size_x
 		mapscreen_size_y = OLD_mapscreen_size_y
@@ -590,7 +592,9 @@ Partial Public Class MainForm
 		MapScreen.Width = (zoom_mapscreen_size_x + 1) * MapPartsSize + mapyohaku_l + mapyohaku_r + 1
 		'追加_3_20020302
 		MapScreen.Height = (zoom_mapscreen_size_y + 1) * MapPartsSize + mapyohaku_l + mapyohaku_r + 1
+		Dim Export_Image As System.Drawing.Image = MapScreen.Image
 		MapScreen.Image = New System.Drawing.Bitmap(MapScreen.Width, MapScreen.Height)
+		If Export_Image IsNot Nothing Then Export_Image.Dispose()
 		' Redraws the display at its restored size before MapScreen is made visible again.
 		Call MapScreen_Print(-255, -1, -1, -1, 0)
 
@@ -600,6 +604,7 @@ Partial Public Class MainForm
 		MapScreen_Ex.Visible = False
 		' A new dialog is created on each call, so it is disposed here.
 		SaveFileDialog1.Dispose()
+		End Try
 	End Sub
 	
 End Class
