@@ -241,7 +241,7 @@ Partial Public Class MainForm
                                         Dim ans, ans2 As Integer
 
                                         'x+true left=X minus false right=X Plus
-                                        ans = (map_max_x \ 2) - FloorCenterCorrection(now_floor, 0) - ftp_buffer2b(cnt, 0)
+                                        ans = (map_max_x \ 2) - FloorCenterCorrection(FloorCnt, 0) - ftp_buffer2b(cnt, 0)
 
                                         plus_x = ans
 
@@ -255,7 +255,7 @@ Partial Public Class MainForm
                                         End If
 
                                         'y+true top=minus false buttom=Plus
-                                        ans2 = map_max_y \ 2 - FloorCenterCorrection(now_floor, 1) - (map_max_y - ftp_buffer2b(cnt, 1))
+                                        ans2 = map_max_y \ 2 - FloorCenterCorrection(FloorCnt, 1) - (map_max_y - ftp_buffer2b(cnt, 1))
 
                                         plus_y = ans2 * (-1)
                                         If ans2 <= 0 Then
@@ -475,6 +475,7 @@ Partial Public Class MainForm
         End Select
 
         ' Background code 0 gives black text; any other value gives white.
+        ForeG.Dispose()
         Select Case PartsTypeBackColor(PartsType)
             Case 0
                 ForeG = New SolidBrush(System.Drawing.Color.Black)
@@ -672,6 +673,7 @@ Partial Public Class MainForm
         map_XY_Type_set(now_floor)
         g.Dispose()
         Fontstr.Dispose()
+        ForeG.Dispose()
         Me.MapScreen.Invalidate()
 
     End Sub

@@ -229,6 +229,18 @@ Public Class ExportTests
                    Assert.Contains("階0", now)
                    Assert.DoesNotContain("階1", now)
 
+                   ' Centred coordinates: each floor is written with its own centre correction, as when it is shown.
+                   For fl = 0 To f.map_max_floor : f.Floor_XY_Type(fl) = 5 : Next
+                   f.FloorCenterCorrection(1, 0) = 2
+                   f.now_floor = 1 : f.FloorChange_After(False)
+                   Export(open, ExportType.Messages, False, dir & "/one.txt")
+                   f.now_floor = 0 : f.FloorChange_After(False)
+                   Export(open, ExportType.Messages, True, dir & "/centred.txt")
+                   Dim centred = IO.File.ReadAllText(dir & "/centred.txt", sjis)
+                   For Each line In IO.File.ReadAllLines(dir & "/one.txt", sjis).Where(Function(l) l.Contains(", "))
+                       Assert.Contains(line, centred)
+                   Next
+
                    ' The map's shape, from the dialog's own button.
                    Dim titles As List(Of String) = Nothing
                    Ui.Answer(Of FileExportForm)(Sub(d)
