@@ -19,6 +19,8 @@ Partial Public Class MainForm
                 ' These offsets reuse the sizes last measured for ItemNameToolTip, not this
                 ' balloon's own text.
                 e.Graphics.DrawString(e.ToolTipText, mfont, SystemBrushes.ActiveCaptionText, e.Bounds.X + Int(ToolTip_WakuSize_big_x - ToolTip_WakuSize_x) / 8, e.Bounds.Y + Int(ToolTip_WakuSize_big_y - ToolTip_WakuSize_y) / 3, sb)
+                mfont.Dispose()
+                sb.Dispose()
 
             Case 2 '固定フォントを大きく表示する
 
@@ -29,6 +31,8 @@ Partial Public Class MainForm
                 sb.LineAlignment = StringAlignment.Near
                 Dim mfont As New Font(set_MsgFont, CSng(set_MsgFontSize))
                 e.Graphics.DrawString(e.ToolTipText, mfont, SystemBrushes.ActiveCaptionText, e.Bounds, sb)
+                mfont.Dispose()
+                sb.Dispose()
 
         End Select
 
@@ -50,8 +54,10 @@ Partial Public Class MainForm
             ToolTip_WakuSize_y = e.ToolTipSize.Height
             ' Measure again at the font size times 1.12, truncated (10 becomes 11). The tooltip
             ' box takes this larger size, which leaves room around the text.
+            mfont.Dispose()
             mfont = New Font(set_ToolTipFont, CSng(Int(set_ToolTipFontSize * 1.12)))
             e.ToolTipSize = TextRenderer.MeasureText(Me.ItemNameToolTip.GetToolTip(e.AssociatedControl), mfont)
+            mfont.Dispose()
 
             ToolTip_WakuSize_big_x = e.ToolTipSize.Width
             ToolTip_WakuSize_big_y = e.ToolTipSize.Height
@@ -81,6 +87,8 @@ Partial Public Class MainForm
             ' Shifting by half the size difference centres the normal-size text in the enlarged
             ' box.
             e.Graphics.DrawString(e.ToolTipText, mfont, SystemBrushes.ActiveCaptionText, e.Bounds.X + Int(ToolTip_WakuSize_big_x - ToolTip_WakuSize_x) / 2, e.Bounds.Y + Int(ToolTip_WakuSize_big_y - ToolTip_WakuSize_y) / 2, sb)
+            mfont.Dispose()
+            sb.Dispose()
         End If
     End Sub
 
