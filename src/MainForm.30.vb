@@ -340,6 +340,8 @@ Partial Public Class MainForm
                 End If
             Else
                 MsgToolTip.Active = False
+                Message_PopUpPrint_PosX = -1
+                Message_PopUpPrint_PosY = -1
             End If
         End If
     End Sub
@@ -350,6 +352,9 @@ Partial Public Class MainForm
             MessagePopUpSw = True
         Else
             MessagePopUpSw = False
+            MsgToolTip.Active = False
+            Message_PopUpPrint_PosX = -1
+            Message_PopUpPrint_PosY = -1
         End If
     End Sub
 
@@ -813,10 +818,19 @@ Partial Public Class MainForm
 
         ' New bitmaps replace the previous images on each call, so no arrow from an earlier layout
         ' remains.
+        Dim OldKeyImage As Image
+        OldKeyImage = Key_Up.Image
         Key_Up.Image = New Bitmap(Key_Up.Width, Key_Up.Height)
+        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
+        OldKeyImage = Key_Down.Image
         Key_Down.Image = New Bitmap(Key_Down.Width, Key_Down.Height)
+        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
+        OldKeyImage = Key_Right.Image
         Key_Right.Image = New Bitmap(Key_Right.Width, Key_Right.Height)
+        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
+        OldKeyImage = Key_Left.Image
         Key_Left.Image = New Bitmap(Key_Left.Width, Key_Left.Height)
+        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
 
         ' Screens 600 pixels tall or less, or H600Mode 1, get no gap between the keys. Otherwise
         ' Left and Right sit 16 pixels away from Up.
@@ -867,13 +881,19 @@ Partial Public Class MainForm
         Dim RectAreaY As Integer = sw * 32
         '↑
         DiskArea = New Rectangle(0, RectAreaY, 32, 32)
-        Graphics.FromImage(Key_Up.Image).DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        Using gUp As Graphics = Graphics.FromImage(Key_Up.Image)
+            gUp.DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        End Using
         '↓
         DiskArea = New Rectangle(32, RectAreaY, 32, 32)
-        Graphics.FromImage(Key_Down.Image).DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        Using gDown As Graphics = Graphics.FromImage(Key_Down.Image)
+            gDown.DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        End Using
         '<-
         DiskArea = New Rectangle(64, RectAreaY, 32, 32)
-        Graphics.FromImage(Key_Left.Image).DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        Using gLeft As Graphics = Graphics.FromImage(Key_Left.Image)
+            gLeft.DrawImage(KeyArrow_img, 0, 0, DiskArea, GraphicsUnit.Pixel)
+        End Using
         '->
         DiskArea = New Rectangle(96, RectAreaY, 32, 32)
         Dim g = Graphics.FromImage(Key_Right.Image)
