@@ -174,6 +174,7 @@ Partial Public Class MainForm
 
         Gra.Dispose()
         Pe.Dispose()
+        StyleBackCol.Dispose()
 
         KabeStyleImage.Invalidate()
     End Sub
