@@ -326,21 +326,25 @@ Partial Public Class MainForm
         ' The bitmap is altered in place, which the control cannot notice, so Invalidate is what
         ' makes the new arrow appear.
         PartsList_UpBtn.Invalidate()
+        g.Dispose()
 
         g = Graphics.FromImage(PartsList_DownBtn.Image)
         rect = New Rectangle(8, 0, 8, 8)
         g.DrawImage(yajirusi001_img, 3, 3, rect, GraphicsUnit.Pixel)
         PartsList_DownBtn.Invalidate()
+        g.Dispose()
 
         g = Graphics.FromImage(ItemList_PageDown_btn.Image)
         rect = New Rectangle(16, 0, 8, 8)
         g.DrawImage(yajirusi001_img, 3, 3, rect, GraphicsUnit.Pixel)
         ItemList_PageDown_btn.Invalidate()
+        g.Dispose()
 
         g = Graphics.FromImage(ItemList_PageUp_btn.Image)
         rect = New Rectangle(24, 0, 8, 8)
         g.DrawImage(yajirusi001_img, 3, 3, rect, GraphicsUnit.Pixel)
         ItemList_PageUp_btn.Invalidate()
+        g.Dispose()
 
         '10-28 Set the display position (X, Y) of the item panel
         ItemPanel_PrintXY_Set()
@@ -357,11 +361,13 @@ Partial Public Class MainForm
         rect = New Rectangle(16, 0, 8, 8)
         g.DrawImage(yajirusi001_img, 3, 3, rect, GraphicsUnit.Pixel)
         FloorMinus_btn.Invalidate()
+        g.Dispose()
 
         g = Graphics.FromImage(FloorPlus_btn.Image)
         rect = New Rectangle(24, 0, 8, 8)
         g.DrawImage(yajirusi001_img, 3, 3, rect, GraphicsUnit.Pixel)
         FloorPlus_btn.Invalidate()
+        g.Dispose()
 
         '3.3 floor list
         g = Graphics.FromImage(FloorName_DropDown_Btn.Image)
