@@ -760,8 +760,12 @@ Partial Public Class MainForm
         Axis_Y.Width = MapAxis_MojiHabaX
         Axis_Y.Height = MapScreen.Height
         '座標軸用イメージビットマップ作成
+        Dim OldAxisX_Image As Image = Axis_X.Image
+        Dim OldAxisY_Image As Image = Axis_Y.Image
         Axis_X.Image = New Bitmap(Axis_X.Width, Axis_X.Height)
         Axis_Y.Image = New Bitmap(Axis_Y.Width, Axis_Y.Height)
+        If OldAxisX_Image IsNot Nothing Then OldAxisX_Image.Dispose()
+        If OldAxisY_Image IsNot Nothing Then OldAxisY_Image.Dispose()
 
         Dim PosX As Long
         Dim PosY As Long
@@ -813,7 +817,9 @@ Partial Public Class MainForm
 
         MapScreen.Width = MapScreen_PosW
         MapScreen.Height = MapScreen_PosH
+        Dim OldMapScreen_Image As Image = MapScreen.Image
         MapScreen.Image = New Bitmap(MapScreen.Width, MapScreen.Height) 'マップエディターイメージ
+        If OldMapScreen_Image IsNot Nothing Then OldMapScreen_Image.Dispose()
 
         'エディター高さ設定
         Me.Height = (mapscreen_size_y + 1) * MapPartsSize + 64 + mapyohaku_l + mapyohaku_r + 96
