@@ -15,7 +15,7 @@ Partial Public Class MainForm
     Private Sub FunctionKey_PartsList_Set()
         Dim midashi As String
         Dim Font As System.Drawing.Font
-        Dim Brush As New SolidBrush(Color.Black)
+        Dim Brush As SolidBrush
         Dim Format As StringFormat
         Dim SF As SizeF
 
