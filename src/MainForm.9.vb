@@ -495,9 +495,9 @@ Partial Public Class MainForm
                         End If
 
                         SabutoneSw = False
-                        If tile_rot_y = end_x And y = -255 Then
+                        If tile_rot_y = end_y And y = -255 Then
                             SabutoneSw = True
-                        ElseIf tile_rot_y = end_x And x = map_pos_x Then
+                        ElseIf tile_rot_y = end_y And y2 = map_pos_y + mapscreen_size_y Then
                             SabutoneSw = True
                         ElseIf tile_rot_y = map_pos_y + mapscreen_size_y Then
                             ' The bottom row of the view always gets a bottom cap, whatever lies
@@ -680,10 +680,10 @@ Partial Public Class MainForm
                         ElseIf kabe_yoko_up <> 0 And kabe_yoko_down <> 0 Then
                             Select Case kabe_kaiten
                                 Case 1
-                                    srcRect = New Rectangle(tile_x + 1, tile_y + h_kabe_yuka, MapPartsSize - (h_kabe_k * 2), MapPartsSize - h_kabe_yuka)
+                                    srcRect = New Rectangle(tile_x + h_kabe_k, tile_y + h_kabe_yuka, MapPartsSize - (h_kabe_k * 2), MapPartsSize - h_kabe_yuka)
                                     canvas.DrawImage(kabe_img, screen_x * MapPartsSize + h_kabe_k + mapyohaku_l, screen_y * MapPartsSize - h_kabe_k + mapyohaku_l, srcRect, GraphicsUnit.Pixel)
                                 Case 2
-                                    srcRect = New Rectangle(tile_x + 1, tile_y, MapPartsSize - (h_kabe_k * 2), MapPartsSize - h_kabe_yuka)
+                                    srcRect = New Rectangle(tile_x + h_kabe_k, tile_y, MapPartsSize - (h_kabe_k * 2), MapPartsSize - h_kabe_yuka)
                                     canvas.DrawImage(kabe_img, screen_x * MapPartsSize + h_kabe_k + mapyohaku_l, screen_y * MapPartsSize - MapPartsSize \ 2 + mapyohaku_l, srcRect, GraphicsUnit.Pixel)
                                 Case Else
                                     srcRect = New Rectangle(tile_x + h_kabe_k, tile_y, MapPartsSize - (h_kabe_k * 2), MapPartsSize)
@@ -821,7 +821,7 @@ Partial Public Class MainForm
                         Else
                             If tile_rot_x = end_x And y = -255 Then
                                 SabutoneSw = True
-                            ElseIf tile_rot_x = end_x And y = map_pos_y Then
+                            ElseIf tile_rot_x = end_x And x2 = map_pos_x + mapscreen_size_x Then
                                 SabutoneSw = True
                             ElseIf tile_rot_x = map_pos_x + mapscreen_size_x Then
                                 ' The last column of the view always gets a right cap when that
@@ -1009,6 +1009,7 @@ Partial Public Class MainForm
                             ' The outline colour is chosen opposite to the text colour.
                             ' PartsTypeBackColor 0 gives a white outline under black text. Every
                             ' other value gives a black outline under white text.
+                            FontColor_brush.Dispose()
                             Select Case PartsTypeBackColor(PartsType)
                                 Case 0
                                     FontColor_brush = New SolidBrush(Color.White)
@@ -1023,6 +1024,7 @@ Partial Public Class MainForm
                             canvas.DrawString(MojiPrintStr, myFont, FontColor_brush, moji_print_x + 1, moji_print_y - 1)
                             canvas.DrawString(MojiPrintStr, myFont, FontColor_brush, moji_print_x - 1, moji_print_y + 1)
                             canvas.DrawString(MojiPrintStr, myFont, FontColor_brush, moji_print_x + 1, moji_print_y + 1)
+                            FontColor_brush.Dispose()
                             Select Case PartsTypeBackColor(PartsType)
                                 Case 0
                                     FontColor_brush = New SolidBrush(Color.Black)
