@@ -240,7 +240,7 @@ Public Class MapSettingForm
             If FormY < 0 Then FormY = 0
         End If
 
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
 
     End Function
 
@@ -364,10 +364,10 @@ Public Class MapSettingForm
         End If
 
         If MainForm.map_max_x > MainForm.MapXY_Max Then
-            MainForm.map_max_x = MainForm.Floor_Max
+            MainForm.map_max_x = MainForm.MapXY_Max
         End If
         If MainForm.map_max_y > MainForm.MapXY_Max Then
-            MainForm.map_max_y = MainForm.Floor_Max
+            MainForm.map_max_y = MainForm.MapXY_Max
         End If
 
 
@@ -402,6 +402,7 @@ Public Class MapSettingForm
         srcRec = New Rectangle(16, 0, 8, 8)
         gD.DrawImage(MainForm.yajirusi001_img, 3, 3, srcRec, GraphicsUnit.Pixel)
         ItemList_PageDown_btn.Invalidate()
+        gD.Dispose()
 
         Dim gu As Graphics = Graphics.FromImage(ItemList_PageUp_btn.Image)
         srcRec = New Rectangle(24, 0, 8, 8)
@@ -1371,10 +1372,6 @@ Public Class MapSettingForm
                     ' = old centre - offset 0, y = old centre + offset 1). That point is moved by
                     ' the same rule as the tiles, then converted into an offset for the new size.
                     ' Example: old max_x 19 gives centre 9, and an offset of 2 gives point 7.
-                    new_center_x = max_x \ 2
-                    new_center_y = max_y \ 2
-                    myst_center_x = MainForm.map_max_x \ 2
-                    myst_center_y = MainForm.map_max_y \ 2
 
                     For Y = 0 To MainForm.Floor_Max
 
@@ -1382,6 +1379,10 @@ Public Class MapSettingForm
                         If MainForm.MapData_EffectDataChk(Y) = True Then
 
                             'フロア別中央点　座標計算
+                            new_center_x = max_x \ 2
+                            new_center_y = max_y \ 2
+                            myst_center_x = MainForm.map_max_x \ 2
+                            myst_center_y = MainForm.map_max_y \ 2
                             myst_x = myst_center_x - MainForm.FloorCenterCorrection(Y, 0)
                             myst_y = myst_center_y + MainForm.FloorCenterCorrection(Y, 1)
 

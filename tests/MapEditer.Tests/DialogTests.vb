@@ -94,9 +94,11 @@ Public Class DialogTests
                 f.now_floor = 0
                 ' Bottom-left base point: rows keep their distance from the bottom row.
                 MapSettings(f, Sub(d) d.Set_map_XY_Type.SelectedIndex = 0)
-                f.mapdata_yuka(0, 19, 3) = 2 : f.mapdata_yuka(0, 2, 4) = 3
+                f.mapdata_yuka(0, 19, 3) = 2 : f.mapdata_yuka(0, 2, 4) = 3 : f.mapdata_yuka(1, 2, 4) = 3
                 f.NowPos_X = 3 : f.NowPos_Y = 18 : f.NowPos_Floor = 0
                 MapSettings(f, Sub(d) d.Set_MapSizeY.Value = 25)
+                ' Two floors with parts and the same centre correction keep the same one.
+                Assert.Equal({f.FloorCenterCorrection(0, 0), f.FloorCenterCorrection(0, 1)}, {f.FloorCenterCorrection(1, 0), f.FloorCenterCorrection(1, 1)})
                 Assert.Equal({2, 3}, {CInt(f.mapdata_yuka(0, 24, 3)), CInt(f.mapdata_yuka(0, 7, 4))})
                 Assert.Equal({3, 23}, {f.NowPos_X, f.NowPos_Y})
                 MapSettings(f, Sub(d) d.Set_MapSizeY.Value = 10)
