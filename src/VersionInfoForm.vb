@@ -26,7 +26,7 @@ Public Class VersionInfoForm
             If FormX < 0 Then FormX = 0
             If FormY < 0 Then FormY = 0
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
     Private Function lng_text_Load() As Boolean
         Dim lng_flie As String
@@ -64,7 +64,7 @@ Public Class VersionInfoForm
         Me.FormBorderStyle = FormBorderStyle.FixedSingle
         '言語ファイルの読み込み
         lng_text_Load()
-        Me.TitleLabel.Text = lng_text(text_Title)
+        Me.TitleLabel.Text = lng_text(text_Title) & If(MainForm.MapXY_Max > 200, " for Wiz#5", "")
         If FormX <> -1 Then
             Me.Location = New Point(FormX, FormY)
         End If
