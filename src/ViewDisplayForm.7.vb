@@ -1860,6 +1860,7 @@ ViewDisp_goto:
         Next Pts
 
         bs.Dispose()
+        ia.Dispose()
         ' Disposing Gr ends drawing but leaves the bitmap itself with ViewScreen.
         Gr.Dispose()
 
