@@ -129,6 +129,7 @@ ExitPoint:
             g.FillRectangle(back, 0, 0, MessageMark.Width, MessageMark.Height)
         End If
         g.Dispose()
+        back.Dispose()
     End Sub
 
     Private Sub FocusMark_Set(sw As Boolean)
@@ -144,6 +145,7 @@ ExitPoint:
             g.FillRectangle(back, 0, 0, FocusMark.Width, FocusMark.Height)
         End If
         g.Dispose()
+        back.Dispose()
     End Sub
 
     Private Sub 設定SToolStripMenuItem_Paint(sender As Object, e As PaintEventArgs) Handles 設定SToolStripMenuItem.Paint
@@ -353,14 +355,17 @@ ExitPoint:
         g = Graphics.FromImage(Key_Up.Image)
         g.DrawImage(MainForm.KeyArrow_img, 0, 0, rec, GraphicsUnit.Pixel)
 
+        g.Dispose()
         rec = New Rectangle(32, picPos, 32, 32)
         g = Graphics.FromImage(Key_Down.Image)
         g.DrawImage(MainForm.KeyArrow_img, 0, 0, rec, GraphicsUnit.Pixel)
 
+        g.Dispose()
         rec = New Rectangle(64, picPos, 32, 32)
         g = Graphics.FromImage(Key_Left.Image)
         g.DrawImage(MainForm.KeyArrow_img, 0, 0, rec, GraphicsUnit.Pixel)
 
+        g.Dispose()
         rec = New Rectangle(96, picPos, 32, 32)
         g = Graphics.FromImage(Key_Right.Image)
         g.DrawImage(MainForm.KeyArrow_img, 0, 0, rec, GraphicsUnit.Pixel)
@@ -427,7 +432,7 @@ ExitPoint:
     End Sub
 
     Friend Sub ViewGrp_File_Output(FileType As Integer, FrameSw As Boolean)
-        Dim ViewFileDialog As New SaveFileDialog
+        Using ViewFileDialog As New SaveFileDialog
         ' Type 0 saves as BMP and type 1 as PNG; any other type, or a cancelled dialog, returns
         ' without writing.
         Select Case FileType
@@ -467,6 +472,7 @@ ExitPoint:
                 Case Else
             End Select
         End If
+        End Using
 
     End Sub
 
