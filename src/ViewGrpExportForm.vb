@@ -29,7 +29,7 @@ Public Class ViewGrpExportForm
             If FormX < 0 Then FormX = 0
             If FormY < 0 Then FormY = 0
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
     ''' <summary>
     ''' Close on a form shown with ShowDialog hides it without disposing it. The choice is stored
@@ -83,12 +83,11 @@ Public Class ViewGrpExportForm
         WakuPrint_Export.Items.Clear()
         Dim w As Integer
         For w = 0 To 3
-            WakuPrint_Export.Items.Add(Export_ViewGrpTypeSw_Name(w))
+            WakuPrint_Export.Items.Add(Export_ViewGrpTypeSw_Name(w) & "")
         Next
         WakuPrint_Export.DropDownStyle = ComboBoxStyle.DropDownList
-        ' MainForm.Export_ViewGrpTypeSw must be 0-3. Under DropDownList, setting Text selects the
-        ' first item with that text.
-        WakuPrint_Export.Text = Export_ViewGrpTypeSw_Name(MainForm.Export_ViewGrpTypeSw)
+        ' MainForm.Export_ViewGrpTypeSw must be 0-3. It selects the item at that index.
+        WakuPrint_Export.SelectedIndex = MainForm.Export_ViewGrpTypeSw
     End Sub
     ''' <summary>
     ''' Saving leaves the dialog open, so several files can be written.
