@@ -125,14 +125,14 @@ Public Class FloorOffsetSetForm
         Me.FormBorderStyle = FormBorderStyle.FixedSingle
 
         'テキストファイルの読み込み
-        Me.lng_text_Load()
-
         ' Captions follow the file's line order: title, Label5, Label6, OK, Cancel.
-        Me.Text = lng_text(text_Title)
-        Me.Label5.Text = lng_text(text_openfile)
-        Me.Label6.Text = lng_text(text_dialog)
-        Me.btnOK.Text = lng_text(text_OK)
-        Me.btnCancel.Text = lng_text(text_Cancel)
+        If Me.lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+            Me.Label5.Text = lng_text(text_openfile)
+            Me.Label6.Text = lng_text(text_dialog)
+            Me.btnOK.Text = lng_text(text_OK)
+            Me.btnCancel.Text = lng_text(text_Cancel)
+        End If
 
 
         '保存した位置での表示

@@ -138,11 +138,10 @@ Public Class FloorReplacementForm
         Me.FormBorderStyle = FormBorderStyle.FixedSingle
 
         'テキストファイルの読み込み
-        Me.lng_text_Load()
-
-
-        Me.btnOK.Text = lng_text(text_OK)
-        Me.btnCancel.Text = lng_text(text_Cancel)
+        If Me.lng_text_Load() Then
+            Me.btnOK.Text = lng_text(text_OK)
+            Me.btnCancel.Text = lng_text(text_Cancel)
+        End If
 
         '保存した位置での表示
         If FormX <> -1 Then

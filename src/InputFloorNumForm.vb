@@ -124,11 +124,11 @@ Public Class InputFloorNumForm
 
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
 
-        ' The result is ignored, so with no file the captions take whatever lng_text holds.
-        lng_text_Load()
-        Me.Text = lng_text(text_Title)
-        btnOK.Text = lng_text(text_OK)
-        btnCancel.Text = lng_text(text_Cancel)
+        If lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+            btnOK.Text = lng_text(text_OK)
+            btnCancel.Text = lng_text(text_Cancel)
+        End If
 
         '====================
         '   フォーム表示場所設定

@@ -63,10 +63,11 @@ Public Class InputNumForm
     End Function
     Private Sub InputNumForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
-        lng_text_Load()
-        If Me.Text = "" Then Me.Text = lng_text(text_Title)
-        btnOK.Text = lng_text(text_OK)
-        btnCancel.Text = lng_text(text_Cancel)
+        If lng_text_Load() Then
+            If Me.Text = "" Then Me.Text = lng_text(text_Title)
+            btnOK.Text = lng_text(text_OK)
+            btnCancel.Text = lng_text(text_Cancel)
+        End If
         If FormX <> -1 Then Me.Location = New Point(FormX, FormY)
         Me.Set_Num.Select()
         ' Selecting the whole number lets typing replace the old value.

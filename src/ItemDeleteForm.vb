@@ -113,8 +113,9 @@ Public Class ItemDeleteForm
         Dim h_p As New Pen(Color.Black)
         h_p.Width = 2
 
-        lng_text_Load()
-        Me.Text = lng_text(text_Title)
+        If lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+        End If
 
         ' Load runs inside MyBase.ShowDialog, so FormX and FormY are already clamped here.
         If FormX <> -1 Then
