@@ -38,8 +38,8 @@ Public Class FloorOffsetSetForm
         Set_X.Value = Old_X
         Set_Y.Value = Old_Y
 
-        MainForm.CenterCorrection_Set_X = Old_X
-        MainForm.CenterCorrection_Set_Y = Old_Y
+        MainForm.FloorOffset_Set_X = Old_X
+        MainForm.FloorOffset_Set_Y = Old_Y
 
         '表示位置用一時変数
         FormX = px
@@ -69,7 +69,7 @@ Public Class FloorOffsetSetForm
         End If
 
 
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     ''' <summary>
@@ -125,14 +125,14 @@ Public Class FloorOffsetSetForm
         Me.FormBorderStyle = FormBorderStyle.FixedSingle
 
         'テキストファイルの読み込み
-        Me.lng_text_Load()
-
         ' Captions follow the file's line order: title, Label5, Label6, OK, Cancel.
-        Me.Text = lng_text(text_Title)
-        Me.Label5.Text = lng_text(text_openfile)
-        Me.Label6.Text = lng_text(text_dialog)
-        Me.btnOK.Text = lng_text(text_OK)
-        Me.btnCancel.Text = lng_text(text_Cancel)
+        If Me.lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+            Me.Label5.Text = lng_text(text_openfile)
+            Me.Label6.Text = lng_text(text_dialog)
+            Me.btnOK.Text = lng_text(text_OK)
+            Me.btnCancel.Text = lng_text(text_Cancel)
+        End If
 
 
         '保存した位置での表示

@@ -52,7 +52,7 @@ Public Class ItemDeleteForm
                 FormY = 0
             End If
         End If
-        MyBase.ShowDialog(Owner)
+        Return MyBase.ShowDialog(Owner)
     End Function
 
     Private Function lng_text_Load() As Boolean
@@ -113,8 +113,9 @@ Public Class ItemDeleteForm
         Dim h_p As New Pen(Color.Black)
         h_p.Width = 2
 
-        lng_text_Load()
-        Me.Text = lng_text(text_Title)
+        If lng_text_Load() Then
+            Me.Text = lng_text(text_Title)
+        End If
 
         ' Load runs inside MyBase.ShowDialog, so FormX and FormY are already clamped here.
         If FormX <> -1 Then
@@ -283,6 +284,7 @@ Public Class ItemDeleteForm
         g2.Dispose()
         g3.Dispose()
         g4.Dispose()
+        h_p.Dispose()
     End Sub
 
     'フォームを右クリックした場合は閉じる
