@@ -3,7 +3,7 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' The export dialog (File > Export and the export button of a selected area), the browser views
-''' and the parts sheets, with the paths of the issue "Make file paths work under Mono".
+''' and the parts sheets, with the file paths they use under Mono.
 ''' </summary>
 Public Class ExportTests
     Inherits WritesFolders

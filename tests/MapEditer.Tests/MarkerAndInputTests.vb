@@ -1,4 +1,4 @@
-''' <summary>Issue "members that no file holds": the arrow keys, InputStrForm and InputMsgForm.</summary>
+''' <summary>The arrow keys that move the position marker, and the InputStrForm and InputMsgForm dialogs.</summary>
 Public Class MarkerAndInputTests
     Private Shared Sub PlaceMarker(f As MainForm, x As Integer, y As Integer)
         f.NowPos_X = x : f.NowPos_Y = y : f.NowPos_Floor = f.now_floor : f.NowPos_Muki = 0 : f.NowPos_PrintSw = True
