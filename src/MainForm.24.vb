@@ -814,10 +814,6 @@ Partial Public Class MainForm
             cpy = 8
         End If
 
-        Dim T As String
-
-        T = MapName
-
         CenterCorrectionSetForm.ShowDialog(Me, FloorCenterCorrection(now_floor, 0), FloorCenterCorrection(now_floor, 1), cpx, cpy, sw)
 
         If CenterCorrectionSetForm.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -853,10 +849,6 @@ Partial Public Class MainForm
         If cpy < 8 Then
             cpy = 8
         End If
-
-        Dim T As String
-
-        T = MapName
 
         FloorOffsetSetForm.ShowDialog(Me, FloorOffset(now_floor, 0), FloorOffset(now_floor, 1), cpx, cpy, True)
 

@@ -322,7 +322,7 @@ Partial Public Class ViewDisplayForm
 
     End Sub
     Friend Sub Map_ViewDisplay()
-        Dim chk_where, chk_kabe, Kabe_SideSc, Parts_Sc As Integer
+        Dim chk_where, Kabe_SideSc, Parts_Sc As Integer
         Dim Dis_Count, PartsSize_X, PartsSize_Y As Integer
 
         ' The flag stays False for the whole redraw and becomes True only after the screen is
