@@ -240,10 +240,10 @@ Partial Public Class MainForm
         Dim fName As String
         ' With no file yet the dialog proposes "MapData"; otherwise it proposes only the file
         ' name, without its folder.
-        If now_FileMame = "" Then
+        If now_FileName = "" Then
             fName = "MapData"
         Else
-            fName = FileName_Filename_clip(now_FileMame)
+            fName = FileName_Filename_clip(now_FileName)
         End If
         sfd.Title = lng_text(text_Save_mapdata)
         sfd.FileName = fName
@@ -254,7 +254,7 @@ Partial Public Class MainForm
             ' The name and title change only when MapData_Save reports success, so a failed save
             ' keeps the old name.
             If MapData_Save(sfd.FileName) Then
-                now_FileMame = sfd.FileName
+                now_FileName = sfd.FileName
                 MainForm_Title_Set()
             End If
         End If
@@ -276,7 +276,7 @@ Partial Public Class MainForm
         ofd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
         If ofd.ShowDialog() = DialogResult.OK Then
             If MapData_Load(ofd.FileName) Then
-                now_FileMame = ofd.FileName
+                now_FileName = ofd.FileName
                 MainForm_Title_Set()
                 ' StartOrEnd_Clear runs only after a successful load, while the mode reset and the
                 ' cancel of a map move below run for any file chosen.
@@ -292,7 +292,7 @@ Partial Public Class MainForm
         Dim sfd As New SaveFileDialog()
         ' With no file yet this acts as Save As proposing "MapData"; otherwise the current file is
         ' overwritten without a dialog and the result of MapData_Save is not used.
-        If now_FileMame = "" Then
+        If now_FileName = "" Then
             sfd.Title = lng_text(text_Save_mapdata)
             sfd.FileName = "MapData"
             sfd.FilterIndex = 1
@@ -300,13 +300,13 @@ Partial Public Class MainForm
             sfd.InitialDirectory = My.Application.Info.DirectoryPath & "/MapData/"
             If sfd.ShowDialog() = DialogResult.OK Then
                 If MapData_Save(sfd.FileName) Then
-                    now_FileMame = sfd.FileName
+                    now_FileName = sfd.FileName
                     MainForm_Title_Set()
                 End If
             End If
             sfd.Dispose()
         Else
-            MapData_Save(now_FileMame)
+            MapData_Save(now_FileName)
             sfd.Dispose()
         End If
     End Sub

@@ -53,11 +53,11 @@ Partial Public Class MainForm
             sb.WriteLine("Auto MapLoad Sw = " & EditerStart_MapLoadSw)
             sb.WriteLine("Auto MapLoad Sw2 = " & EditerStart_MapLoadSw2)
             ' When the clip returns Nothing, the stored path is written unchanged.
-            Dim now_FileMame2 = OutSideFilePath_FileName_clip(now_FileMame, "")
-            If now_FileMame2 Is Nothing Then
-                sb.WriteLine("Auto MapLoad Path = " & now_FileMame)
+            Dim now_FileName2 = OutSideFilePath_FileName_clip(now_FileName, "")
+            If now_FileName2 Is Nothing Then
+                sb.WriteLine("Auto MapLoad Path = " & now_FileName)
             Else
-                sb.WriteLine("Auto MapLoad Path = " & now_FileMame2)
+                sb.WriteLine("Auto MapLoad Path = " & now_FileName2)
             End If
 
             sb.WriteLine("Auto MapLoad Floor Sw = " & MapLoad_SetFloorSw)

@@ -283,10 +283,10 @@ Partial Public Class MainForm
 				End If
 				Call Map_GraphicFile_Axis_Print(now_floor)
 				'フロアー指定
-				If now_FileMame = "" Then
+				If now_FileName = "" Then
 					fn_Head = "map_html"
 				Else
-					fn_Head = FileName_Filename_clip(now_FileMame)
+					fn_Head = FileName_Filename_clip(now_FileName)
 					fn_Head = FileSave_Filename_clip(fn_Head)
 				End If
 				SaveFileDialog1.Title = lng_text(text_SavecurrentfloorHTML)
@@ -329,10 +329,10 @@ Partial Public Class MainForm
 				End If
 			Case 3
 				' 更新処理 
-				If now_FileMame = "" Then
+				If now_FileName = "" Then
 					fn_Head = "map_html"
 				Else
-					fn_Head = FileName_Filename_clip(now_FileMame)
+					fn_Head = FileName_Filename_clip(now_FileName)
 					fn_Head = FileSave_Filename_clip(fn_Head)
 				End If
 				SaveFileDialog1.Title = lng_text(text_SaveallfloorHTML)

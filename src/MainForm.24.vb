@@ -301,14 +301,14 @@ Partial Public Class MainForm
         ' Maps with MapXY_Max above 200 get the "for Wiz#5" title.
         If MapXY_Max > 200 Then
             'WIZ6
-            If now_FileMame <> "" Then
-                Me.Text = lng_text(text_Title) & " for Wiz#5 - [" & FileName_Filename_clip(now_FileMame) & "]"
+            If now_FileName <> "" Then
+                Me.Text = lng_text(text_Title) & " for Wiz#5 - [" & FileName_Filename_clip(now_FileName) & "]"
             Else
                 Me.Text = lng_text(text_Title) & " for Wiz#5"
             End If
         Else
-            If now_FileMame <> "" Then
-                Me.Text = lng_text(text_Title) & " - [" & FileName_Filename_clip(now_FileMame) & "]"
+            If now_FileName <> "" Then
+                Me.Text = lng_text(text_Title) & " - [" & FileName_Filename_clip(now_FileName) & "]"
             Else
                 Me.Text = lng_text(text_Title)
             End If

@@ -414,7 +414,7 @@ Partial Public Class MainForm
             If Sw = True Then
                 ' The file name, title and mode change only after a successful load.
                 If MapData_Load(EditerStart_MapPath) = True Then
-                    now_FileMame = EditerStart_MapPath
+                    now_FileName = EditerStart_MapPath
                     MainForm_Title_Set()
                     StartOrEnd_Clear()
                     ControlMode_PutSet()

@@ -260,7 +260,7 @@ Partial Public Class MainForm
 
 
         'Default file name is'No explicit'
-        now_FileMame = ""
+        now_FileName = ""
 
 
         'Use default floor and level

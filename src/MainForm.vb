@@ -455,7 +455,7 @@ Partial Public Class MainForm
     ''' This is Nothing until a file is opened or saved. An = "" test is True for Nothing, but path
     ''' calls that take it as an argument may throw on Nothing.
     ''' </summary>
-    Private now_FileMame As String                                  '現在のマップ名 オープンしてるファイル 
+    Private now_FileName As String                                  '現在のマップ名 オープンしてるファイル 
     Friend now_floor As Integer                            '現在のフロア
     Private now_ItemMode As Integer                                 'アイテムモード
     Private now_ItemNumber As Integer                       'アイテム番号

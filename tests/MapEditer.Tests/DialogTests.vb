@@ -212,7 +212,7 @@ Public Class DialogTests
                 Assert.Single(Ui.AnswerBoxes(DialogResult.No, Sub() Ui.Invoke(f, "AutoMapLoad")))
                 Assert.NotEqual("自動で開く迷宮", f.MapName)
                 Ui.AnswerBoxes(DialogResult.Yes, Sub() Ui.Invoke(f, "AutoMapLoad"))
-                Assert.Equal({"自動で開く迷宮", file}, {f.MapName, CStr(Field(f, "now_FileMame"))})
+                Assert.Equal({"自動で開く迷宮", file}, {f.MapName, CStr(Field(f, "now_FileName"))})
                 Assert.Equal(2, f.now_floor)
                 ' Without the question and without the floor switch the map opens at once on floor 0.
                 setting(True, False, False, True)

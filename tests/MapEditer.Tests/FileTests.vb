@@ -112,7 +112,7 @@ Public Class FileTests
     End Function
 
     Private Shared Function FileName(f As MainForm) As String
-        Return CStr(Ui.Invoke(f, "now_FileMame"))
+        Return CStr(Ui.Invoke(f, "now_FileName"))
     End Function
 
     <Fact>
