@@ -36,9 +36,9 @@ Partial Class MainForm
     Friend WithEvents CutBtn As Label
     Friend WithEvents FloorName_Text As Label
     Friend WithEvents MapName_Text As Label
-    Friend WithEvents Map_OutsideFfile_open_btn As Button
+    Friend WithEvents Map_OutsideFile_open_btn As Button
     Friend WithEvents Map_OutsideFile_txt As Label
-    Friend WithEvents Floor_OutsideFfile_open_btn As Button
+    Friend WithEvents Floor_OutsideFile_open_btn As Button
     Friend WithEvents Floor_OutsideFile_txt As Label
     Friend WithEvents Label_Map_OutsideFile_txt As Label
     Friend WithEvents Label_Floor_OutsideFile_txt As Label

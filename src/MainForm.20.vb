@@ -237,7 +237,7 @@ Partial Public Class MainForm
         Map_OutsideFile_txt.Text = FileName_Filename_clip(Map_OutsideFile_Name)
         Floor_OutsideFile_txt.Text = FileName_Filename_clip(Floor_OutsideFile_Name(now_floor))
     End Sub
-    Private Sub Map_OutsideFfile_open_btn_Click(sender As Object, e As EventArgs) Handles Map_OutsideFfile_open_btn.Click
+    Private Sub Map_OutsideFile_open_btn_Click(sender As Object, e As EventArgs) Handles Map_OutsideFile_open_btn.Click
         ' Any failure to start the file is reported as not found, whether the name is empty, the
         ' file is missing or no program opens it.
         Try
@@ -247,7 +247,7 @@ Partial Public Class MainForm
         End Try
     End Sub
 
-    Private Sub Floor_OutsideFfile_open_btn_Click(sender As Object, e As EventArgs) Handles Floor_OutsideFfile_open_btn.Click
+    Private Sub Floor_OutsideFile_open_btn_Click(sender As Object, e As EventArgs) Handles Floor_OutsideFile_open_btn.Click
         Try
             Process.Start(Floor_OutsideFile_Name(now_floor))
         Catch

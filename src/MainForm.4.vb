@@ -142,8 +142,8 @@ Partial Public Class MainForm
         Label_Zahyo_X.Text = lng_text(text_x2)
         Label_Zahyo_Y.Text = lng_text(text_y2)
 
-        Map_OutsideFfile_open_btn.Text = lng_text(text_Open)
-        Floor_OutsideFfile_open_btn.Text = lng_text(text_Open)
+        Map_OutsideFile_open_btn.Text = lng_text(text_Open)
+        Floor_OutsideFile_open_btn.Text = lng_text(text_Open)
 
         CutBtn.Text = lng_text(text_Cut)
         CopyBtn.Text = lng_text(text_Copy)
@@ -394,7 +394,7 @@ Partial Public Class MainForm
         Label_Map_OutsideFile_txt_X = Label_Map_OutsideFile_txt.Location.X
         Map_OutsideFile_txt_X = Map_OutsideFile_txt.Location.X
         Map_OutsideFile_txt_W = Map_OutsideFile_txt.Width
-        Map_OutsideFfile_open_btn_X = Map_OutsideFfile_open_btn.Location.X
+        Map_OutsideFile_open_btn_X = Map_OutsideFile_open_btn.Location.X
 
 
         FloorName_Text_W = FloorName_Text.Width
@@ -412,7 +412,7 @@ Partial Public Class MainForm
         Label_Floor_OutsideFile_txt_X = Label_Floor_OutsideFile_txt.Location.X
         Floor_OutsideFile_txt_X = Floor_OutsideFile_txt.Location.X
         Floor_OutsideFile_txt_W = Floor_OutsideFile_txt.Width
-        Floor_OutsideFfile_open_btn_X = Floor_OutsideFfile_open_btn.Location.X
+        Floor_OutsideFile_open_btn_X = Floor_OutsideFile_open_btn.Location.X
 
         CenterCorrection_Panel_W = CenterCorrection_Panel.Width             '2-20  Remember original width
         CenterCorrection_Panel_H = CenterCorrection_Panel.Height            '2-11 Remember original length

@@ -519,10 +519,10 @@ Partial Public Class MainForm
             ' The file box starts after the minus button, the page label and the plus button: 16 +
             ' page width + 16 from the minus button's X.
             SideSpaceW_Long = FloorMinus_btn.Location.X + 32 + Floor_Page.Width
-            Map_OutsideFile_txt.Width = MapNamePanel.Width - SideSpaceW_Long - Map_OutsideFfile_open_btn.Width - 10
+            Map_OutsideFile_txt.Width = MapNamePanel.Width - SideSpaceW_Long - Map_OutsideFile_open_btn.Width - 10
             Map_OutsideFile_txt.Location = New Point(SideSpaceW_Long, Label_Map_OutsideFile_txt.Location.Y)
 
-            Map_OutsideFfile_open_btn.Location = New Point(Map_OutsideFile_txt.Location.X + Map_OutsideFile_txt.Width + 4, Map_OutsideFfile_open_btn.Location.Y)
+            Map_OutsideFile_open_btn.Location = New Point(Map_OutsideFile_txt.Location.X + Map_OutsideFile_txt.Width + 4, Map_OutsideFile_open_btn.Location.Y)
 
             ' The label is right-aligned to the box it names, so it must follow the box's final X.
             Label_Map_OutsideFile_txt.Location = New Point(Map_OutsideFile_txt.Location.X - Label_Map_OutsideFile_txt.Width, Label_Map_OutsideFile_txt.Location.Y)
@@ -532,7 +532,7 @@ Partial Public Class MainForm
 
             Floor_OutsideFile_txt.Width = Map_OutsideFile_txt.Width
             Floor_OutsideFile_txt.Location = New Point(Map_OutsideFile_txt.Location.X, Floor_OutsideFile_txt.Location.Y)
-            Floor_OutsideFfile_open_btn.Location = New Point(Map_OutsideFfile_open_btn.Location.X, Floor_OutsideFfile_open_btn.Location.Y)
+            Floor_OutsideFile_open_btn.Location = New Point(Map_OutsideFile_open_btn.Location.X, Floor_OutsideFile_open_btn.Location.Y)
 
             Label_Floor_OutsideFile_txt.Visible = False 'ラベル"床ファイル"
 
@@ -554,7 +554,7 @@ Partial Public Class MainForm
 
             Label_Map_OutsideFile_txt.Location = New Point(Label_Map_OutsideFile_txt_X, Label_Map_OutsideFile_txt.Location.Y)
             Map_OutsideFile_txt.Location = New Point(Map_OutsideFile_txt_X, Map_OutsideFile_txt.Location.Y)
-            Map_OutsideFfile_open_btn.Location = New Point(Map_OutsideFfile_open_btn_X, Map_OutsideFfile_open_btn.Location.Y)
+            Map_OutsideFile_open_btn.Location = New Point(Map_OutsideFile_open_btn_X, Map_OutsideFile_open_btn.Location.Y)
 
             FloorName_DropDown_Btn.Location = New Point(FloorName_DropDown_Btn_X, FloorName_DropDown_Btn.Location.Y)
 
@@ -564,7 +564,7 @@ Partial Public Class MainForm
 
             Label_Floor_OutsideFile_txt.Location = New Point(Label_Floor_OutsideFile_txt_X, Label_Floor_OutsideFile_txt.Location.Y)
             Floor_OutsideFile_txt.Location = New Point(Floor_OutsideFile_txt_X, Floor_OutsideFile_txt.Location.Y)
-            Floor_OutsideFfile_open_btn.Location = New Point(Floor_OutsideFfile_open_btn_X, Floor_OutsideFfile_open_btn.Location.Y)
+            Floor_OutsideFile_open_btn.Location = New Point(Floor_OutsideFile_open_btn_X, Floor_OutsideFile_open_btn.Location.Y)
             Label_Map_OutsideFile_txt.Visible = True
             Label_Floor_OutsideFile_txt.Visible = True
 
@@ -584,7 +584,7 @@ Partial Public Class MainForm
                 Map_OutsideFile_txt.Width = Map_OutsideFile_txt_W - TargetScreenSize + SideSpaceW_Long
 
                 Map_OutsideFile_txt.Location = New Point(Map_OutsideFile_txt_X - SideSpaceW_Long, Map_OutsideFile_txt.Location.Y)
-                Map_OutsideFfile_open_btn.Location = New Point(Map_OutsideFfile_open_btn_X - TargetScreenSize, Map_OutsideFfile_open_btn.Location.Y)
+                Map_OutsideFile_open_btn.Location = New Point(Map_OutsideFile_open_btn_X - TargetScreenSize, Map_OutsideFile_open_btn.Location.Y)
 
                 FloorName_Text.Width = FloorName_Text_W - TargetScreenSize + 4
                 FloorName_DropDown_Btn.Location = New Point(FloorName_DropDown_Btn_X - TargetScreenSize + 4, FloorName_DropDown_Btn.Location.Y)
@@ -596,7 +596,7 @@ Partial Public Class MainForm
                 Floor_OutsideFile_txt.Width = Floor_OutsideFile_txt_W - TargetScreenSize + SideSpaceW_Long
 
                 Floor_OutsideFile_txt.Location = New Point(Floor_OutsideFile_txt_X - SideSpaceW_Long, Floor_OutsideFile_txt.Location.Y)
-                Floor_OutsideFfile_open_btn.Location = New Point(Floor_OutsideFfile_open_btn_X - TargetScreenSize, Floor_OutsideFfile_open_btn.Location.Y)
+                Floor_OutsideFile_open_btn.Location = New Point(Floor_OutsideFile_open_btn_X - TargetScreenSize, Floor_OutsideFile_open_btn.Location.Y)
 
                 MapNamePanel.Width = MapScreen.Width
 

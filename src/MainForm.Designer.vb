@@ -116,10 +116,10 @@ Partial Class MainForm
         Me.Floor_Page = New System.Windows.Forms.Label()
         Me.FloorPlus_btn = New System.Windows.Forms.PictureBox()
         Me.FloorMinus_btn = New System.Windows.Forms.PictureBox()
-        Me.Floor_OutsideFfile_open_btn = New System.Windows.Forms.Button()
+        Me.Floor_OutsideFile_open_btn = New System.Windows.Forms.Button()
         Me.Floor_OutsideFile_txt = New System.Windows.Forms.Label()
         Me.Map_OutsideFile_txt = New System.Windows.Forms.Label()
-        Me.Map_OutsideFfile_open_btn = New System.Windows.Forms.Button()
+        Me.Map_OutsideFile_open_btn = New System.Windows.Forms.Button()
         Me.FloorName_Text = New System.Windows.Forms.Label()
         Me.MapName_Text = New System.Windows.Forms.Label()
         Me.Label_FloorName_Text = New System.Windows.Forms.Label()
@@ -875,10 +875,10 @@ Partial Class MainForm
         Me.MapNamePanel.Controls.Add(Me.Floor_Page)
         Me.MapNamePanel.Controls.Add(Me.FloorPlus_btn)
         Me.MapNamePanel.Controls.Add(Me.FloorMinus_btn)
-        Me.MapNamePanel.Controls.Add(Me.Floor_OutsideFfile_open_btn)
+        Me.MapNamePanel.Controls.Add(Me.Floor_OutsideFile_open_btn)
         Me.MapNamePanel.Controls.Add(Me.Floor_OutsideFile_txt)
         Me.MapNamePanel.Controls.Add(Me.Map_OutsideFile_txt)
-        Me.MapNamePanel.Controls.Add(Me.Map_OutsideFfile_open_btn)
+        Me.MapNamePanel.Controls.Add(Me.Map_OutsideFile_open_btn)
         Me.MapNamePanel.Controls.Add(Me.FloorName_Text)
         Me.MapNamePanel.Controls.Add(Me.MapName_Text)
         Me.MapNamePanel.Controls.Add(Me.Label_FloorName_Text)
@@ -931,14 +931,14 @@ Partial Class MainForm
         Me.FloorMinus_btn.TabIndex = 4
         Me.FloorMinus_btn.TabStop = False
         '
-        'Floor_OutsideFfile_open_btn
+        'Floor_OutsideFile_open_btn
         '
-        Me.Floor_OutsideFfile_open_btn.Location = New System.Drawing.Point(268, 65)
-        Me.Floor_OutsideFfile_open_btn.Name = "Floor_OutsideFfile_open_btn"
-        Me.Floor_OutsideFfile_open_btn.Size = New System.Drawing.Size(52, 23)
-        Me.Floor_OutsideFfile_open_btn.TabIndex = 10
-        Me.Floor_OutsideFfile_open_btn.Text = "開く"
-        Me.Floor_OutsideFfile_open_btn.UseVisualStyleBackColor = True
+        Me.Floor_OutsideFile_open_btn.Location = New System.Drawing.Point(268, 65)
+        Me.Floor_OutsideFile_open_btn.Name = "Floor_OutsideFile_open_btn"
+        Me.Floor_OutsideFile_open_btn.Size = New System.Drawing.Size(52, 23)
+        Me.Floor_OutsideFile_open_btn.TabIndex = 10
+        Me.Floor_OutsideFile_open_btn.Text = "開く"
+        Me.Floor_OutsideFile_open_btn.UseVisualStyleBackColor = True
         '
         'Floor_OutsideFile_txt
         '
@@ -962,14 +962,14 @@ Partial Class MainForm
         Me.Map_OutsideFile_txt.TabIndex = 8
         Me.Map_OutsideFile_txt.Text = "MAP OUTSIDE"
         '
-        'Map_OutsideFfile_open_btn
+        'Map_OutsideFile_open_btn
         '
-        Me.Map_OutsideFfile_open_btn.Location = New System.Drawing.Point(268, 20)
-        Me.Map_OutsideFfile_open_btn.Name = "Map_OutsideFfile_open_btn"
-        Me.Map_OutsideFfile_open_btn.Size = New System.Drawing.Size(52, 23)
-        Me.Map_OutsideFfile_open_btn.TabIndex = 7
-        Me.Map_OutsideFfile_open_btn.Text = "開く"
-        Me.Map_OutsideFfile_open_btn.UseVisualStyleBackColor = True
+        Me.Map_OutsideFile_open_btn.Location = New System.Drawing.Point(268, 20)
+        Me.Map_OutsideFile_open_btn.Name = "Map_OutsideFile_open_btn"
+        Me.Map_OutsideFile_open_btn.Size = New System.Drawing.Size(52, 23)
+        Me.Map_OutsideFile_open_btn.TabIndex = 7
+        Me.Map_OutsideFile_open_btn.Text = "開く"
+        Me.Map_OutsideFile_open_btn.UseVisualStyleBackColor = True
         '
         'FloorName_Text
         '

@@ -104,7 +104,7 @@ Partial Public Class MainForm
     Private Label_Map_OutsideFile_txt_X As Long         'マップのリンク先表示テキストX
     Private Map_OutsideFile_txt_X As Long                     'マップのリンク先表示テキストの文字表示X
     Private Map_OutsideFile_txt_W As Long                       'マップのリンク先表示テキストの文字数
-    Private Map_OutsideFfile_open_btn_X As Long        'マップのリンク先のオープンボタン座標X 
+    Private Map_OutsideFile_open_btn_X As Long        'マップのリンク先のオープンボタン座標X 
     Private FloorName_Text_W As Long                             'フロア名横幅
     Private FloorName_DropDown_Btn_X As Long                   'フロアドロップダウンボタンX
     Private FloorMinus_btn_X As Long                    'フロア－∇ボタンX
@@ -116,7 +116,7 @@ Partial Public Class MainForm
     Private Label_Floor_OutsideFile_txt_X As Long         'マップのリンク先表示テキストX
     Private Floor_OutsideFile_txt_X As Long                         'フロアのリンク先表示テキストの文字表示X
     Private Floor_OutsideFile_txt_W As Long                         'フロアのリンク先表示テキストの横幅
-    Private Floor_OutsideFfile_open_btn_X As Long                         'マップのリンク先のオープンボタン座標X 
+    Private Floor_OutsideFile_open_btn_X As Long                         'マップのリンク先のオープンボタン座標X 
     'コントロールリスト
     Private ItemList_W As Long                                   '画面表示用横範囲
     Private ItemList_H As Long                                   '画面表示用縦範囲
