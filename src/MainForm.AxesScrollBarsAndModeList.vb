@@ -636,7 +636,9 @@ Partial Public Class MainForm
 
         ' Each call replaces the list image, so the selection frame has to be drawn again
         ' afterward with ControlSelectList_Draw.
+        Dim OldImage As Image = ControlSelectList.Image
         ControlSelectList.Image = New Bitmap(ControlSelectList.Width, ControlSelectList.Height)
+        If OldImage IsNot Nothing Then OldImage.Dispose()
 
         control_menu_img.MakeTransparent()
 
