@@ -636,9 +636,7 @@ Partial Public Class MainForm
 
         ' Each call replaces the list image, so the selection frame has to be drawn again
         ' afterward with ControlSelectList_Draw.
-        Dim OldImage As Image = ControlSelectList.Image
-        ControlSelectList.Image = New Bitmap(ControlSelectList.Width, ControlSelectList.Height)
-        If OldImage IsNot Nothing Then OldImage.Dispose()
+        BlankImage_Set(ControlSelectList)
 
         control_menu_img.MakeTransparent()
 

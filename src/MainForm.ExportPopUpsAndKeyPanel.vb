@@ -818,19 +818,10 @@ Partial Public Class MainForm
 
         ' New bitmaps replace the previous images on each call, so no arrow from an earlier layout
         ' remains.
-        Dim OldKeyImage As Image
-        OldKeyImage = Key_Up.Image
-        Key_Up.Image = New Bitmap(Key_Up.Width, Key_Up.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Down.Image
-        Key_Down.Image = New Bitmap(Key_Down.Width, Key_Down.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Right.Image
-        Key_Right.Image = New Bitmap(Key_Right.Width, Key_Right.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Left.Image
-        Key_Left.Image = New Bitmap(Key_Left.Width, Key_Left.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
+        BlankImage_Set(Key_Up)
+        BlankImage_Set(Key_Down)
+        BlankImage_Set(Key_Right)
+        BlankImage_Set(Key_Left)
 
         ' Screens 600 pixels tall or less, or H600Mode 1, get no gap between the keys. Otherwise
         ' Left and Right sit 16 pixels away from Up.

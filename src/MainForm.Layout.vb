@@ -743,6 +743,15 @@ Partial Public Class MainForm
     End Sub
 
 
+    ''' <summary>
+    ''' Gives Box a new blank bitmap of its own size and disposes the image it replaces.
+    ''' </summary>
+    Friend Shared Sub BlankImage_Set(ByVal Box As PictureBox)
+        Dim OldImage As Image = Box.Image
+        Box.Image = New Bitmap(Box.Width, Box.Height)
+        If OldImage IsNot Nothing Then OldImage.Dispose()
+    End Sub
+
     Private Sub MapAxis_Set() 'MapScreen_setから分割20150420
 
         '文字幅設定 20140720
@@ -760,12 +769,8 @@ Partial Public Class MainForm
         Axis_Y.Width = MapAxis_MojiHabaX
         Axis_Y.Height = MapScreen.Height
         '座標軸用イメージビットマップ作成
-        Dim OldAxisX_Image As Image = Axis_X.Image
-        Dim OldAxisY_Image As Image = Axis_Y.Image
-        Axis_X.Image = New Bitmap(Axis_X.Width, Axis_X.Height)
-        Axis_Y.Image = New Bitmap(Axis_Y.Width, Axis_Y.Height)
-        If OldAxisX_Image IsNot Nothing Then OldAxisX_Image.Dispose()
-        If OldAxisY_Image IsNot Nothing Then OldAxisY_Image.Dispose()
+        BlankImage_Set(Axis_X)
+        BlankImage_Set(Axis_Y)
 
         Dim PosX As Long
         Dim PosY As Long
@@ -817,9 +822,7 @@ Partial Public Class MainForm
 
         MapScreen.Width = MapScreen_PosW
         MapScreen.Height = MapScreen_PosH
-        Dim OldMapScreen_Image As Image = MapScreen.Image
-        MapScreen.Image = New Bitmap(MapScreen.Width, MapScreen.Height) 'マップエディターイメージ
-        If OldMapScreen_Image IsNot Nothing Then OldMapScreen_Image.Dispose()
+        BlankImage_Set(MapScreen) 'マップエディターイメージ
 
         'エディター高さ設定
         Me.Height = (mapscreen_size_y + 1) * MapPartsSize + 64 + mapyohaku_l + mapyohaku_r + 96

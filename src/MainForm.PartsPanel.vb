@@ -36,9 +36,7 @@ Partial Public Class MainForm
             FunctionKey_PartsList.Width = ((27 * 12) + 6)
         End If
         FunctionKey_PartsList.Height = 36
-        Dim OldImage As Image = FunctionKey_PartsList.Image
-        FunctionKey_PartsList.Image = New Bitmap(FunctionKey_PartsList.Width, FunctionKey_PartsList.Height)
-        If OldImage IsNot Nothing Then OldImage.Dispose()
+        BlankImage_Set(FunctionKey_PartsList)
         Dim g As Graphics = Graphics.FromImage(FunctionKey_PartsList.Image)
 
         g.FillRectangle(Brush02, 0, 0, FunctionKey_PartsList.Width, FunctionKey_PartsList.Height)

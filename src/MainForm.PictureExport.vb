@@ -592,9 +592,7 @@ Partial Public Class MainForm
 			MapScreen.Width = (zoom_mapscreen_size_x + 1) * MapPartsSize + mapyohaku_l + mapyohaku_r + 1
 			'追加_3_20020302
 			MapScreen.Height = (zoom_mapscreen_size_y + 1) * MapPartsSize + mapyohaku_l + mapyohaku_r + 1
-			Dim Export_Image As System.Drawing.Image = MapScreen.Image
-			MapScreen.Image = New System.Drawing.Bitmap(MapScreen.Width, MapScreen.Height)
-			If Export_Image IsNot Nothing Then Export_Image.Dispose()
+			BlankImage_Set(MapScreen)
 			' Redraws the display at its restored size before MapScreen is made visible again.
 			Call MapScreen_Print(-255, -1, -1, -1, 0)
 

@@ -2,9 +2,7 @@ Partial Public Class ViewDisplayForm
     Inherits System.Windows.Forms.Form
 
     Private Sub Map_ViewDisplay_Frame_Set()
-        Dim OldImage As System.Drawing.Image = ViewScreen_Frame.Image
-        ViewScreen_Frame.Image = New Bitmap(ViewScreen_Frame.Width, ViewScreen_Frame.Height)
-        If OldImage IsNot Nothing Then OldImage.Dispose()
+        MainForm.BlankImage_Set(ViewScreen_Frame)
         Dim Image1 As Graphics = Graphics.FromImage(ViewScreen_Frame.Image)
 
         ' Copy area: the view size plus a 32-pixel margin, from the frame picture's top-left.

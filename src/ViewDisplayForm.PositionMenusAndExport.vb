@@ -120,9 +120,7 @@ ExitPoint:
 
         ' A new bitmap is made on every call. When on, the 32x32 top left of the mark image is
         ' drawn; when off, the box is filled with its back color.
-        Dim OldImage As Image = MessageMark.Image
-        MessageMark.Image = New Bitmap(MessageMark.Width, MessageMark.Height)
-        If OldImage IsNot Nothing Then OldImage.Dispose()
+        MainForm.BlankImage_Set(MessageMark)
         Dim g As Graphics = Graphics.FromImage(MessageMark.Image)
         If sw Then
             Dim rec As New Rectangle(0, 0, 32, 32)
@@ -138,9 +136,7 @@ ExitPoint:
         Dim back As New SolidBrush(FocusMark.BackColor)
 
         ' Same scheme as the message mark: on draws the 32x32 icon, off clears to the back color.
-        Dim OldImage As Image = FocusMark.Image
-        FocusMark.Image = New Bitmap(FocusMark.Width, FocusMark.Height)
-        If OldImage IsNot Nothing Then OldImage.Dispose()
+        MainForm.BlankImage_Set(FocusMark)
         Dim g As Graphics = Graphics.FromImage(FocusMark.Image)
         If sw Then
             Dim rec As New Rectangle(0, 0, 32, 32)
@@ -303,19 +299,10 @@ ExitPoint:
     End Sub
 
     Private Sub KeyArrow_Set(sw As Integer)
-        Dim OldKeyImage As Image
-        OldKeyImage = Key_Up.Image
-        Key_Up.Image = New Bitmap(Key_Up.Width, Key_Up.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Down.Image
-        Key_Down.Image = New Bitmap(Key_Down.Width, Key_Down.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Right.Image
-        Key_Right.Image = New Bitmap(Key_Right.Width, Key_Right.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
-        OldKeyImage = Key_Left.Image
-        Key_Left.Image = New Bitmap(Key_Left.Width, Key_Left.Height)
-        If OldKeyImage IsNot Nothing Then OldKeyImage.Dispose()
+        MainForm.BlankImage_Set(Key_Up)
+        MainForm.BlankImage_Set(Key_Down)
+        MainForm.BlankImage_Set(Key_Right)
+        MainForm.BlankImage_Set(Key_Left)
 
         Dim px_run As Long
         Dim py_run As Long
