@@ -1209,10 +1209,10 @@ Partial Public Class MainForm
 
                         sp_time = MapPartsSize / BackUpSize
 
-                        ' CInt rounds half to even, so a ratio of 1.5 gives an integer divisor of
-                        ' 2. The remainder on the next line is taken against the unrounded ratio.
-                        anser_x = (mapscreen_size_x + 1) \ CInt(sp_time)
-                        anser_y = CInt((mapscreen_size_x + 1) Mod (sp_time))
+                        ' The ratio is 1.5, so the cell count is divided as a Double and any
+                        ' remainder, even half a cell, rounds it up. From size 29, 30 cells give 20.
+                        anser_x = CInt(Math.Floor((mapscreen_size_x + 1) / sp_time))
+                        anser_y = CInt(Math.Ceiling((mapscreen_size_x + 1) Mod (sp_time)))
 
                         If anser_y <> 0 Then
                             anser_x = anser_x + 1
@@ -1220,8 +1220,8 @@ Partial Public Class MainForm
 
                         mapscreen_size_x_max_zoom = anser_x - 1
 
-                        anser_x = (mapscreen_size_y + 1) \ CInt(sp_time)
-                        anser_y = CInt((mapscreen_size_y + 1) Mod (sp_time))
+                        anser_x = CInt(Math.Floor((mapscreen_size_y + 1) / sp_time))
+                        anser_y = CInt(Math.Ceiling((mapscreen_size_y + 1) Mod (sp_time)))
 
                         If anser_y <> 0 Then
                             anser_x = anser_x + 1

@@ -183,7 +183,8 @@ Public Class ViewTests
             Try
                 Dim cells = f.mapscreen_size_x
                 Ui.Pick(f.PartsSizeList, 1)
-                Assert.Equal(24, f.MapPartsSize)
+                ' The cells shown at 16 px, counted at 24 px and rounded up: 20 cells give 14.
+                Assert.Equal({24, CInt(Math.Ceiling((cells + 1) * 16 / 24)) - 1}, {f.MapPartsSize, f.mapscreen_size_x})
                 Ui.Pick(f.PartsSizeList, 0)
                 Ui.Pick(f.PartsSizeList, 2)
                 Assert.Equal(32, f.MapPartsSize)
