@@ -23,10 +23,6 @@ Public Class InputFloorNumForm
 
         NumOrNameSw = Sw
 
-        ' Value is set before the new limits, so Old_Num must already fit the range on the
-        ' control, which is 1 to 100 from the designer on first show.
-        Set_Num.Value = Old_Num
-
         ' Max is first raised to at least Min, then the range is widened to include Old_Num. For
         ' example, Old 5, Max 3 and Min 1 give 1 to 5.
         If Num_Max < Num_Min Then
@@ -41,6 +37,8 @@ Public Class InputFloorNumForm
 
         Set_Num.Maximum = Num_Max
         Set_Num.Minimum = Num_Min
+        ' Value is set after the new limits, which always include Old_Num.
+        Set_Num.Value = Old_Num
 
 
         FormX = px
