@@ -433,8 +433,8 @@ Partial Public Class MainForm
             ' A pen stroke is centred on its outline. Moving in by half the 2-pixel width and
             ' shrinking by the full width keeps the stroke inside the margin. With MapPartsSize 32
             ' the box is 24 and the outline 22.
-            x = x + CInt(myPen.Width) \ 2
-            y = y + CInt(myPen.Width) \ 2
+            x = CInt(myPen.Width) \ 2
+            y = CInt(myPen.Width) \ 2
 
             x = x + margin_size
             y = y + margin_size
